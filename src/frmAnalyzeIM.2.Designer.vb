@@ -1,0 +1,54 @@
+Partial Class frmAnalyzeIM
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControl As System.Windows.Forms.TabControl
+    Friend WithEvents tabFOVs As System.Windows.Forms.TabPage
+    Friend WithEvents myMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents MenuToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TabSet As System.Windows.Forms.TabPage
+    Friend WithEvents TabReport As System.Windows.Forms.TabPage
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents myPB As System.Windows.Forms.PictureBox
+    Friend WithEvents TabInfoSettings As System.Windows.Forms.TabPage
+    Friend WithEvents myDGchn As System.Windows.Forms.DataGridView
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents myDGSetDef As System.Windows.Forms.DataGridView
+    Friend WithEvents myDGovlDef As System.Windows.Forms.DataGridView
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TLP_TV As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents cmdRoiReport As System.Windows.Forms.Button
+    Friend WithEvents cmdShowROIInfo As System.Windows.Forms.Button
+    Friend WithEvents cmdShowMarkerInfo As System.Windows.Forms.Button
+    Friend WithEvents cmdShowInfoCells As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents cmdCalculateValidCells As System.Windows.Forms.Button
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents optNavigate As System.Windows.Forms.RadioButton
+    Friend WithEvents optROI As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents cmdSampleReport As System.Windows.Forms.Button
+    Friend WithEvents dgReportB As System.Windows.Forms.DataGridView
+    Friend WithEvents dgReportA As System.Windows.Forms.DataGridView
+    Friend WithEvents grpCountingFrame As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents numCFbottom As System.Windows.Forms.NumericUpDown
+    Friend WithEvents numCFtop As System.Windows.Forms.NumericUpDown
+    Friend WithEvents numCFright As System.Windows.Forms.NumericUpDown
+    Friend WithEvents numCFleft As System.Windows.Forms.NumericUpDown
+    Friend WithEvents chkCFshow As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCFenabled As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdCFupdate As System.Windows.Forms.Button
+    Friend WithEvents SaveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtInfo As System.Windows.Forms.TextBox
+    Friend WithEvents TabSampleReport As System.Windows.Forms.TabPage
+    Friend WithEvents cmdGetReport As System.Windows.Forms.Button
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents optDraw As System.Windows.Forms.RadioButton
+    Friend WithEvents optSelect As System.Windows.Forms.RadioButton
+    Friend WithEvents optMarker As System.Windows.Forms.RadioButton
+    Friend WithEvents optCell As System.Windows.Forms.RadioButton
+End Class

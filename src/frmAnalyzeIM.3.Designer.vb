@@ -1,0 +1,55 @@
+Partial Class frmAnalyzeIM
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents optRemove As System.Windows.Forms.RadioButton
+    Friend WithEvents ShowCellInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResetZoomToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CellInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TabControlReport As System.Windows.Forms.TabControl
+    Friend WithEvents TReport As System.Windows.Forms.TabPage
+    Friend WithEvents TReportSMP As System.Windows.Forms.TabPage
+    Friend WithEvents TReportRoi As System.Windows.Forms.TabPage
+    Friend WithEvents TReportCell As System.Windows.Forms.TabPage
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents cmdRepGenSMPREP As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents cmdRepGenROIREP As System.Windows.Forms.Button
+    Friend WithEvents cmdCalcROIGrayValues As System.Windows.Forms.Button
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents lbCellRepCHN As System.Windows.Forms.ListBox
+    Friend WithEvents lbCellRepSet As System.Windows.Forms.ListBox
+    Friend WithEvents lbCellRepSMP As System.Windows.Forms.ListBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents lbCellRepFeat As System.Windows.Forms.ListBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents cmdRepGenCELLREP As System.Windows.Forms.Button
+    Friend WithEvents txtReport As System.Windows.Forms.RichTextBox
+    Friend WithEvents FOVInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MinimizeTreeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExpandTreeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents gbCellVol As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdCalcEFDandVol As System.Windows.Forms.Button
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents numNrEFDHarmReconstruction As System.Windows.Forms.NumericUpDown
+    Friend WithEvents optEFDreconstructionFixedNrHarm As System.Windows.Forms.RadioButton
+    Friend WithEvents optEFDreconstructionDynamicNrHarm As System.Windows.Forms.RadioButton
+    Friend WithEvents txtMenuInfo As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SelectAllSamplesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeselectAllSamplesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SelectSamplesContainingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeselectSamplesContainingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SelectAllFOVsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeselectAllFOVsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MarkerInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ROIInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkReportShowET As System.Windows.Forms.CheckBox
+    Friend WithEvents chkReportShowMarks As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdRepGenFOVREP As System.Windows.Forms.Button
+    Friend WithEvents chkReportShowCF As System.Windows.Forms.CheckBox
+End Class
