@@ -56,3 +56,13 @@ Public Class CELL
     'EndSpecialCases---------
 
 End Class
+
+''' <summary>
+''' Display state of a cell; na must stay 0, since a state above 0 is drawn.
+''' </summary>
+Public Enum CELLSTATE2 As Integer
+    na = 0
+    valNOT
+    ValSet
+    ValSubSet
+End Enum

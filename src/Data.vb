@@ -1688,7 +1688,7 @@ PROC_ERROR:
                                             cln.Execute(ClipperLib.ClipType.ctIntersection, cpR, ClipperLib.PolyFillType.pftEvenOdd, ClipperLib.PolyFillType.pftEvenOdd)
                                             volAB = 0
                                             For q = 0 To cpR.Count - 1
-                                                volAB += ClipperLib.Clipper.Area(cpR(q), True)
+                                                volAB += ClipperLib.Clipper.Area(cpR(q))
                                             Next
 
                                             ' Only a positive summed area becomes an OVL, so

@@ -26,3 +26,9 @@ Public Class Mark
     Public Y As Integer
 
 End Class
+
+Public Enum enuShape As Integer
+    Circle
+    Square
+    Triangle
+End Enum

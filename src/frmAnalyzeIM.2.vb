@@ -4,18 +4,36 @@ Partial Public Class frmAnalyzeIM
     Public Property selFOV As FOV
     Public Property selSMP As SMP
     Public Property selCHN As CHN
-    Public Property selROIIndex As Integer
-    Public Property selCellIndex As Integer
+    ''' <summary>
+    ''' Both indexes start at -1, which lies outside any zero-based index, so they can mark that
+    ''' nothing is selected.
+    ''' </summary>
+    Public Property selROIIndex As Integer = -1
+    Public Property selCellIndex As Integer = -1
 
-    Public Property IMGw As Integer
-    Public Property IMGh As Integer
-    Public Property IMGdx As Integer                                             'current shift of the image to display (upper left corner)
-    Public Property IMGdy As Integer
-    Public Property IMGzoom As Single                                            'current magnification of the image to display
-    Public Property IMGzoomFactIn As Single                                      'increase of the magnification of the image per step
-    Public Property IMGzoomFactOut As Single                                     'increase of the magnification of the image per step
-    Public Property IMGzoomMin As Single                                         'minimal possible magnification
-    Public Property IMGzoomMax As Single                                         'maximal possible magnification
+    ''' <summary>
+    ''' Width and height stay 0 until set.
+    ''' </summary>
+    Public Property IMGw As Integer = 0
+    Public Property IMGh As Integer = 0
+    Public Property IMGdx As Integer = 0                                             'current shift of the image to display (upper left corner)
+    Public Property IMGdy As Integer = 0
+    ''' <summary>
+    ''' A zoom of 1.0 draws the image at unscaled size.
+    ''' </summary>
+    Public Property IMGzoom As Single = 1.0                                            'current magnification of the image to display
+    ''' <summary>
+    ''' These step factors are not reciprocals: 1.0 * 1.02 * 0.98 = 0.9996, so one step in followed
+    ''' by one step out does not return exactly to the starting zoom.
+    ''' </summary>
+    Public Property IMGzoomFactIn As Single = 1.02                                      'increase of the magnification of the image per step
+    Public Property IMGzoomFactOut As Single = 0.98                                     'increase of the magnification of the image per step
+    ''' <summary>
+    ''' Zoom bounds of 0.05 to 15. From 1.0, about 137 steps at 1.02 reach 15 and about 149 steps at
+    ''' 0.98 reach 0.05.
+    ''' </summary>
+    Public Property IMGzoomMin As Single = 0.05                                         'minimal possible magnification
+    Public Property IMGzoomMax As Single = 15                                         'maximal possible magnification
 
     Public Property ptImgMouseDown As Point                                      'PictureBox Control: coordinates of left mouse button down in original resolution
 
@@ -26,7 +44,7 @@ Partial Public Class frmAnalyzeIM
         ' metadata file in DirMetadata before the dialogs are hidden.
         If IMD.ForcedExit = False Then
             If System.Windows.Forms.MessageBox.Show("Do you want to save your changes before you exit?", "Attention ...", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                IMD.SaveDataSetToFiles(IO.Path.Combine(IMD.DirMetadata, IMD.FNMetadata))
+                IMD.SaveDataSetToFiles(IO.Path.Combine(IMD.DirMetadata, IMD.FNMetadata), True)
             End If
         End If
 

@@ -118,7 +118,7 @@ Partial Public Class frmAnalyzeIM
         If e.Button = MouseButtons.None Then
             If myModus = enumModus.mSelect Or myModus = enumModus.mRemove Then
 
-                If myObject = enumObject.mSMP Then
+                If myObject = enumObject.mCell Then
                     Dim tmpClosestPolyID As Integer = Me.ClosestPolyID
 
                     Dim polys As New List(Of Integer)
@@ -220,12 +220,12 @@ Partial Public Class frmAnalyzeIM
 
                             ' Overlap counts are listed only for channels after the selected one.
                             ' NrOVL is indexed like IMD.lCHN.
-                            For fv = Me.selCHN.ID + 1 To tmpPoly.NrOVL.Count - 1
+                            For fv As Integer = Me.selCHN.ID + 1 To tmpPoly.NrOVL.Count - 1
                                 CellInfoStringBuilder.AppendFormat("{0,11}: {1,-7}" & vbCrLf, "OVL-" & IMD.lCHN(fv).UsrName, tmpPoly.NrOVL(fv))
                             Next
 
                             If tmpPoly.lAddMGV.Count > 0 Then
-                                For fv = 0 To tmpPoly.lAddMGV.Count - 1
+                                For fv As Integer = 0 To tmpPoly.lAddMGV.Count - 1
                                     CellInfoStringBuilder.Append(vbCrLf)
                                     ' Additional MGV values pair by index with selCHN.ImgAddName.
                                     CellInfoStringBuilder.AppendFormat("{0,11}" & vbCrLf, Me.selCHN.ImgAddName(fv))

@@ -85,14 +85,14 @@ Partial Public Class frmAnalyzeIM
                         ' This query is not filtered by channel, so the ROI listing includes cells
                         ' of every channel, while the plain listing shows only selCHN.
                         Dim qryCellsData = From C In IMD.lCELL
-                                           Where (C.ROI_contains_cell(mROI))
+                                           Where (C.FOVID_fk = mROI.FOVID_fk)
                                            Select C
 
                         For Each row In qryCellsData
 
                             Dim cpsA As New Clipper()
                             Dim mPoly = (From C In IMD.lPOLY
-                                         Where C.FOVID_fk = row.FOVID_fk And C.lCellsID_fk.Contains(row.ID)).First
+                                         Where C.FOVID_fk = row.FOVID_fk And C.ID = row.ID).First
                             Dim LinePtsA As New List(Of IntPoint)
                             Dim LinePtsB As New List(Of IntPoint)
                             Dim Results As New List(Of List(Of IntPoint))
@@ -388,14 +388,14 @@ Partial Public Class frmAnalyzeIM
             Next
 
             Dim qryCellsData = From C In IMD.lCELL
-                               Where (C.ROI_contains_cell(mROI))
+                               Where (C.FOVID_fk = mROI.FOVID_fk)
                                Select C
 
             For Each row In qryCellsData
 
                 Dim cpsA As New Clipper()
                 Dim mPoly = (From C In IMD.lPOLY
-                             Where C.FOVID_fk = row.FOVID_fk And C.lCellsID_fk.Contains(row.ID)).First
+                             Where C.FOVID_fk = row.FOVID_fk And C.ID = row.ID).First
                 Dim LinePtsA As New List(Of IntPoint)
                 Dim LinePtsB As New List(Of IntPoint)
                 Dim Results As New List(Of List(Of IntPoint))

@@ -292,10 +292,10 @@ Partial Public Class frmAnalyzeIM
                                                        Return C.FOVID_fk = cy.FOVID_fk
                                                    End Function)
                 myClip = New ClipperLib.Clipper
-                ' Every cell's IDPoly must exist in lPOLY. First throws InvalidOperationException
+                ' Every cell's ID must exist in lPOLY. First throws InvalidOperationException
                 ' otherwise.
                 Dim curPoly As POLY = IMD.lPOLY.First(Function(Pl)
-                                                          Return Pl.ID = cc.IDPoly
+                                                          Return Pl.ID = cc.ID
                                                       End Function)
 
                 Dim pathsub As New List(Of ClipperLib.IntPoint), pathclip As New List(Of ClipperLib.IntPoint), solution As New List(Of List(Of ClipperLib.IntPoint))

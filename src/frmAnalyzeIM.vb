@@ -63,42 +63,9 @@ Partial Public Class frmAnalyzeIM
     ''' WithEvents here means assigning a new Data object detaches handlers from the old one and
     ''' attaches them to the new one.
     ''' </summary>
-    Private WithEvents IMD As Data
-
-    ''' <summary>
-    ''' Both indexes start at -1, which lies outside any zero-based index, so they can mark that
-    ''' nothing is selected.
-    ''' </summary>
-    Private _selROIIndex As Integer = -1
-    Private _selCellIndex As Integer = -1
-
-    ''' <summary>
-    ''' Width and height stay 0 until set.
-    ''' </summary>
-    Private _IMGw As Integer = 0
-    Private _IMGh As Integer = 0
-
-    Private _IMGdx As Integer = 0
-    Private _IMGdy As Integer = 0
-    ''' <summary>
-    ''' A zoom of 1.0 draws the image at unscaled size.
-    ''' </summary>
-    Private _IMGzoom As Single = 1.0
+    Public WithEvents IMD As Data
 
     Public DefaultZoomFactor As Single = 1.0
-
-    ''' <summary>
-    ''' These step factors are not reciprocals: 1.0 * 1.02 * 0.98 = 0.9996, so one step in followed
-    ''' by one step out does not return exactly to the starting zoom.
-    ''' </summary>
-    Private _IMGzoomFactIn As Single = 1.02
-    Private _IMGzoomFactOut As Single = 0.98
-    ''' <summary>
-    ''' Zoom bounds of 0.05 to 15. From 1.0, about 137 steps at 1.02 reach 15 and about 149 steps at
-    ''' 0.98 reach 0.05.
-    ''' </summary>
-    Private _IMGzoomMin As Single = 0.05
-    Private _IMGzoomMax As Single = 15
 
     Private myG As Graphics
     Private myGzoom As Graphics

@@ -61,6 +61,7 @@ Public Class frmStart
         txtValidation.Text &= vbNewLine & vbNewLine
 
         Call UserVal()
+        Call DoValidation()
         txtValidation.Text &= vbNewLine & Val_strNotice
 
         txtValidation.Text &= vbNewLine & "This is a special Example Institute version (B. Sample 2025)"
@@ -212,16 +213,12 @@ Public Class frmStart
             strErrList &= "- BitMiracle.LibTiff.NET.dll is missing at the program folder!" & vbNewLine
         End If
 
-        If Not My.Computer.FileSystem.FileExists("Ciloci.Flee.dll") Then
-            strErrList &= "- Ciloci.Flee.dll is missing at the program folder!" & vbNewLine
+        If Not My.Computer.FileSystem.FileExists("Flee.dll") Then
+            strErrList &= "- Flee.dll is missing at the program folder!" & vbNewLine
         End If
 
-        If Not My.Computer.FileSystem.FileExists("clipper_library.dll") Then
-            strErrList &= "- clipper_library.dll is missing at the program folder!" & vbNewLine
-        End If
-
-        If Not My.Computer.FileSystem.FileExists("FleeExpression.dll") Then
-            strErrList &= "- FleeExpression.dll is missing at the program folder!" & vbNewLine
+        If Not My.Computer.FileSystem.FileExists("VexTile.Clipper.dll") Then
+            strErrList &= "- VexTile.Clipper.dll is missing at the program folder!" & vbNewLine
         End If
 
         If strErrList <> "" Then
@@ -231,7 +228,7 @@ Public Class frmStart
             strOverallCheckResult &= "    --> Please, unzip the program folder first to create a valid installation."
             strOverallCheckResult &= vbNewLine
             strOverallCheckResult &= vbNewLine & "- Make sure ACMEtool and the needed dlls are all together in one and the same folder!"
-            strOverallCheckResult &= "    --> The ACMEtool folder should contain at least ACMEtoolX_yyyy_mm_dd.exe, BitMiracle.LibTiff.NET.dll, Ciloci.Flee.dll, clipper_library.dll, and FleeExpression.dll."
+            strOverallCheckResult &= "    --> The ACMEtool folder should contain at least ACMEtoolX_yyyy_mm_dd.exe, BitMiracle.LibTiff.NET.dll, Flee.dll and VexTile.Clipper.dll."
             strOverallCheckResult &= vbNewLine
             strOverallCheckResult &= vbNewLine & " - The ACMEtool folder should not be protected, it must be 'installed' (saved) at a location without any restrictions and  with full user rights."
             strOverallCheckResult &= "    --> Move the ACMEtool folder with all its components to a non protected location on your harddisk and try again, e.g., a data partion d:\ ."
