@@ -2354,7 +2354,7 @@ PROC_ERROR:
 
             Dim di As New IO.DirectoryInfo(FO.SelectedPath)
             _DirImages = FO.SelectedPath
-            Dim diar1 As IO.FileInfo() = di.GetFiles()
+            Dim diar1 As IO.FileInfo() = di.GetFiles().OrderBy(Function(f) f.Name, StringComparer.OrdinalIgnoreCase).ToArray()
             Dim aFile As IO.FileInfo
             Dim ExFn As String
             Dim ext As String
@@ -2449,9 +2449,9 @@ PROC_ERROR:
                     curFOV.SMPID_fk = _SMP_Auswahl.ID
                     curFOV.strFOVNr = CurFOV1._strFOV_Nr
 
-                    ' ET and Ext are filled by position from this FOV's images in listing order,
+                    ' ET and Ext are filled by position from this FOV's images in name order,
                     ' not matched by channel name. Slot k belongs to the channel with ID k only if
-                    ' every FOV lists its images in the same channel order as ChnNs.
+                    ' every FOV has its images in the same channel order as ChnNs.
                     Dim ETis = From s In _lstImage Where (s._intSMP_Nr = curFOV.SMPNr_fk And s._intFOV_Nr = curFOV.FOVNr) Select s._strExp_Time
                     Dim Eis = From s In _lstImage Where (s._intSMP_Nr = curFOV.SMPNr_fk And s._intFOV_Nr = curFOV.FOVNr) Select s._strSuffix
                     curFOV.ET = New Integer(_lCHN.Count - 1) {}

@@ -23,9 +23,9 @@ Public Class frmAutoImageQC
     Private Sub cmdDoAIQCselection_Click(sender As Object, e As EventArgs) Handles cmdDoAIQCselection.Click
         Dim indChn As Integer = lbCHNAIQC.SelectedIndex
         Dim gotData As Data = frmCreateIM.GetData()
-        ' The limits only apply once the analysis has been run for this channel; the Nothing check
-        ' comes first so an unset entry is never read as a Boolean.
-        If Not IsNothing(gotData.AIQCdone(indChn)) AndAlso gotData.AIQCdone(indChn) Then
+        ' The limits only apply once the analysis has been run for this channel; AIQCdone stays
+        ' Nothing until the first analysis, so that check comes first.
+        If Not IsNothing(gotData.AIQCdone) AndAlso gotData.AIQCdone(indChn) Then
             ' Unchecked measures keep -1 and are passed on as -1.
             Dim contrastLim1 As Single = -1 : Dim contrastLim2 As Single = -1
             Dim mgvLim1 As Single = -1 : Dim mgvLim2 As Single = -1 : Dim mgvLimMin1 As Single = -1 : Dim mgvLimMin2 As Single = -1

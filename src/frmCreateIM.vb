@@ -443,9 +443,8 @@ Public Class frmCreateIM
                 lbIpCHNs.Items.Item(lbIpCHNs.SelectedIndex) = .UsrName
                 .ImgRefName = lbRefImg.SelectedItem.ToString
                 .ImgRefID = lbRefImg.SelectedIndex
-                ' Index 0 or no selection gives ID -1 and an empty name, as when a channel is
-                ' added.
-                If lbBinImg.SelectedIndex > 0 Then
+                ' No selection gives ID -1 and an empty name, as when a channel is added.
+                If lbBinImg.SelectedIndex >= 0 Then
                     .ImgBinName = lbBinImg.SelectedItem.ToString
                     .ImgBinID = lbBinImg.SelectedIndex
                 Else
@@ -644,9 +643,8 @@ Public Class frmCreateIM
             c.ImgRefID = lbRefImg.SelectedIndex
 
 
-            ' Index 0 and no selection both give no binary image, stored as ID -1 and an empty
-            ' name.
-            If lbBinImg.SelectedIndex > 0 Then
+            ' No selection gives no binary image, stored as ID -1 and an empty name.
+            If lbBinImg.SelectedIndex >= 0 Then
                 c.ImgBinName = lbBinImg.SelectedItem.ToString
                 c.ImgBinID = lbBinImg.SelectedIndex
             Else

@@ -1,0 +1,49 @@
+Public Class MetadataCreationTests
+
+    <Fact>
+    Public Sub ProcessingWritesTheMetadataFolderWithCells()
+        Dim im3 As String = CreateDataSet()
+        Dim dirMeta As String = Path.GetDirectoryName(im3)
+        Assert.True(File.Exists(im3))
+        For Each fn In {"_SMP.DAT", "_FOV.DAT", "_CHN.DAT", "_UsedCulture.DAT"}
+            Assert.True(File.Exists(Path.Combine(dirMeta, fn)), fn)
+        Next
+        ' Per FOV: channel A holds 2 + FOVNr spots, channel B two.
+        Dim expected As Integer() = {5, 6, 5, 6}
+        For id As Integer = 0 To 3
+            Assert.True(File.Exists(Path.Combine(dirMeta, id & "_POLY.DAT")))
+            Assert.True(File.Exists(Path.Combine(dirMeta, id & "_OVL.DAT")))
+            Using br As New BinaryReader(File.OpenRead(Path.Combine(dirMeta, id & "_CELL.DAT")))
+                Assert.Equal(expected(id), br.ReadInt32())
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ChannelsAndExposureSlotsFollowTheNameOrderWhateverTheListing()
+        Dim dir As String = MakeImageFolder()
+        Dim d As New Data
+        d.AnalyzeDirectory(dir, False)
+        Assert.True(d.DirectoryIsOk)
+        Assert.Equal({"A", "B"}, d.lCHN.Select(Function(c) c.FileName).ToArray())
+        For Each fov In d.lFOV
+            Dim smp = d.lSMP.First(Function(s) s.ID = fov.SMPID_fk)
+            Assert.Equal({10, 20}, fov.ET)
+            For Each chn In d.lCHN
+                Assert.True(File.Exists(Path.Combine(dir, d.GetImageFN(smp, fov, chn))))
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheFirstChannelCanBeTheBinaryImage()
+        Using f As New frmCreateIM(), answer As New DialogAnswerer()
+            CallPrivate(f, "StartNewFolderAnalysis", MakeImageFolder(), False)
+            AddChannel(f, 1, "B", 0)
+            Dim c As CHN = f.GetData().lCHNip(0)
+            Assert.Equal(0, c.ImgBinID)
+            Assert.Equal("A", c.ImgBinName)
+        End Using
+    End Sub
+
+End Class
