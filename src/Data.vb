@@ -817,8 +817,8 @@ Public Class Data
         Dim I As Integer = br.ReadInt32
         For J As Integer = 0 To C - 1
             curFOV = New FOV
-            ReDim curFOV.ET(I)
-            ReDim curFOV.Ext(I)
+            ReDim curFOV.ET(I - 1)
+            ReDim curFOV.Ext(I - 1)
             For B As Integer = 0 To I - 1
                 curFOV.ET(B) = br.ReadInt32
                 curFOV.Ext(B) = br.ReadString

@@ -76,6 +76,7 @@ Public Class ROI
         performanceTestArray(0) = STP.ElapsedMilliseconds
         grPath.AddPolygon(P)
         performanceTestArray(1) = STP.ElapsedMilliseconds
+        Pinside = New List(Of Point)
 
         ' Bounds are inclusive, so pixels on the box edges are tested too.
         For X = pLeft To pRight

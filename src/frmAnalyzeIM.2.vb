@@ -252,7 +252,9 @@ Partial Public Class frmAnalyzeIM
         txtBoxColumChnFarb.Name = ""
         txtBoxColumChnFarb.ToolTipText = ""
         txtBoxColumChnFarb.HeaderText = ""
-        ' This 2-pixel unnamed column has no binding and is read-only.
+        ' This 2-pixel unnamed column has no binding and is read-only. Its minimum width is
+        ' lowered first, since a width below MinimumWidth is refused on Mono.
+        txtBoxColumChnFarb.MinimumWidth = 2
         txtBoxColumChnFarb.Width = 2
         txtBoxColumChnFarb.ReadOnly = True
 
@@ -284,7 +286,7 @@ Partial Public Class frmAnalyzeIM
             ' ShowSubSet and ShowNotSet.
             .TrueValue = 1
             .FalseValue = 0
-            .FlatStyle = FlatStyle.Popup
+            .FlatStyle = FlatStyle.Flat
             .ReadOnly = False
         End With
 
@@ -299,7 +301,7 @@ Partial Public Class frmAnalyzeIM
             .Width = 50
             .TrueValue = 1
             .FalseValue = 0
-            .FlatStyle = FlatStyle.Popup
+            .FlatStyle = FlatStyle.Flat
             .ReadOnly = False
         End With
 
@@ -314,7 +316,7 @@ Partial Public Class frmAnalyzeIM
             .Width = 50
             .TrueValue = 1
             .FalseValue = 0
-            .FlatStyle = FlatStyle.Popup
+            .FlatStyle = FlatStyle.Flat
             .ReadOnly = False
         End With
 

@@ -46,7 +46,7 @@ Partial Public Class frmAnalyzeIM
             If TabControl.SelectedIndex = 0 Then
                 ' The Tag value "INVISIBLE" records that DlgFOVInfo was shown when tab 0 was left.
                 ' It is reopened only in that case.
-                If DlgFOVInfo.Tag.ToString = "INVISIBLE" Then
+                If CStr(DlgFOVInfo.Tag) = "INVISIBLE" Then
                     DlgFOVInfo.Visible = True
                     DlgFOVInfo.Tag = ""
                 End If
@@ -272,10 +272,10 @@ Partial Public Class frmAnalyzeIM
             MyOutput.AppendFormat("{0,10}", objMark.MarkerID_fk)
             MyOutput.AppendFormat("{0,10}", objMark.X)
             MyOutput.AppendFormat("{0,10}", objMark.Y)
-            ' Marker IDs start at 1, so lMarker is indexed with MarkerID_fk - 1.
-            MyOutput.AppendFormat("{0,20}", IMD.lMarker(objMark.MarkerID_fk - 1).Name)
-            MyOutput.AppendFormat("{0,20}", IMD.lMarker(objMark.MarkerID_fk - 1).Shape)
-            MyOutput.AppendFormat("{0,50}", IMD.lMarker(objMark.MarkerID_fk - 1).Description)
+            ' The mark's marker is found by its ID.
+            MyOutput.AppendFormat("{0,20}", IMD.lMarker.Find(Function(m) m.ID = objMark.MarkerID_fk).Name)
+            MyOutput.AppendFormat("{0,20}", IMD.lMarker.Find(Function(m) m.ID = objMark.MarkerID_fk).Shape)
+            MyOutput.AppendFormat("{0,50}", IMD.lMarker.Find(Function(m) m.ID = objMark.MarkerID_fk).Description)
             MyOutput.Append(vbCrLf)
             id = id + 1
         Next
@@ -338,8 +338,8 @@ Partial Public Class frmAnalyzeIM
                         ROIinfo.Append(vbCrLf)
                         ROIinfo.AppendFormat("{0,10}", Math.Round(objROI.Area, 2))
                         ROIinfo.AppendFormat("{0,15}", Math.Round(objROI.Perimeter, 2))
-                        ROIinfo.AppendFormat("{0,9}", objROI.pLeft)
-                        ROIinfo.AppendFormat("{0,10}", objROI.pTop)
+                        ROIinfo.AppendFormat("{0,9}", objROI.pTop)
+                        ROIinfo.AppendFormat("{0,10}", objROI.pLeft)
                         ROIinfo.AppendFormat("{0,11}", objROI.pRight)
                         ROIinfo.AppendFormat("{0,12}", objROI.pBottom)
                         ROIinfo.Append(vbCrLf)

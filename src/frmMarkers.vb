@@ -9,10 +9,9 @@ Public Class frmMarkers
         Me.Top = 0
 
         UpdateMarkersFromList()
-        ' Setting SelectedIndex in code does not raise Click, so the controls are not loaded from
-        ' the marker first; this call writes the controls' current values into the selected
-        ' marker.
-        UpdateMarkersFromGUI()
+        ' Setting SelectedIndex in code does not raise Click, so the controls are loaded from the
+        ' selected marker here and the window shows it.
+        If lbMarkers.SelectedIndex >= 0 Then lbMarkers_Click(lbMarkers, EventArgs.Empty)
     End Sub
     Private Sub UpdateMarkersFromList()
         lbMarkers.Items.Clear()
@@ -33,8 +32,8 @@ Public Class frmMarkers
                 If lbMarkers.Items(k).ToString = markerName Then lbMarkers.SelectedIndex = k
             Next
         Else
-            ' AddMarker numbers IDs from 1, so 0 matches none of the markers it creates.
-            frmAnalyzeIM.IMD.selMarkerID = 0
+            ' Without a valid selection the first marker is selected.
+            frmAnalyzeIM.IMD.selMarkerID = frmAnalyzeIM.IMD.lMarker(0).ID
             lbMarkers.SelectedIndex = 0
         End If
     End Sub

@@ -119,4 +119,28 @@ Friend Module TestData
         Return Path.Combine(im3, name & ".IM3")
     End Function
 
+    ''' <summary>Opens the analysis window on a data set, as "Load Metadata" does.</summary>
+    Public Function OpenAnalysis(im3 As String) As frmAnalyzeIM
+        StartFFN = im3
+        Dim f As frmAnalyzeIM = Global.nspace_obderen.My.MyProject.Forms.frmAnalyzeIM
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Public Sub CloseAnalysis(f As frmAnalyzeIM)
+        f.IMD.ForcedExit = True
+        f.Close()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Adds a closed ROI with the given corners to a FOV, as drawing one does.</summary>
+    Public Function AddRoi(f As frmAnalyzeIM, fovID As Integer, left As Single, top As Single, right As Single, bottom As Single) As ROI
+        Dim r As New ROI With {.ID = f.IMD.lROI.Count, .FOVID_fk = fovID, .Name = "R" & f.IMD.lROI.Count, .Category = "cat",
+                               .P = {New PointF(left, top), New PointF(right, top), New PointF(right, bottom), New PointF(left, bottom)}}
+        r.CalculateAreaAndPerimeter()
+        f.IMD.lROI.Add(r)
+        Return r
+    End Function
+
 End Module
