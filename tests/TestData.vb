@@ -14,7 +14,8 @@ Friend Module TestData
     ''' <summary>
     ''' Writes 2 samples x 2 FOVs x 2 channels as gray .bmp files named
     ''' SampleNr_FOVNr_Channel_SampleName_ExposureTime.bmp. Channel A (10 ms) holds 2 + FOVNr bright
-    ''' spots of radius 5, channel B (20 ms) two spots of radius 4 on the first two spots of A.
+    ''' spots of radius 5, channel B (20 ms) two spots of radius 4 on the first two spots of A;
+    ''' spot i has the gray value 120 + 20 i.
     ''' The files of FOV 1 are written A before B, those of FOV 2 B before A.
     ''' </summary>
     Public Function MakeImageFolder() As String
@@ -29,7 +30,7 @@ Friend Module TestData
                     Using b As New Bitmap(160, 120, PixelFormat.Format24bppRgb), g As Graphics = Graphics.FromImage(b)
                         g.Clear(Color.FromArgb(20, 20, 20))
                         For i As Integer = 0 To n - 1
-                            g.FillEllipse(New SolidBrush(Color.FromArgb(200, 200, 200)), Spots(i).X - r, Spots(i).Y - r, 2 * r, 2 * r)
+                            g.FillEllipse(New SolidBrush(Color.FromArgb(120 + 20 * i, 120 + 20 * i, 120 + 20 * i)), Spots(i).X - r, Spots(i).Y - r, 2 * r, 2 * r)
                         Next
                         b.Save(Path.Combine(dir, String.Format("{0:000}_{1:000}_{2}_S{0}_{3}.bmp", smp, fov, chn, If(chn = "A", 10, 20))), ImageFormat.Bmp)
                     End Using
