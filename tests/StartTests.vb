@@ -13,4 +13,54 @@ Public Class StartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DarkModeTakesThePersonalColorsOrTheBuiltInOnesAndUncheckingRestoresSystemColors()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "acme_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "myPersonalDarkModeColors.txt"), {"100", "30", "Yellow", "Red"})
+        Dim before As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = dir
+        Try
+            Using f As New frmStart()
+                f.cbDarkMode.Checked = True
+                Assert.True(f.DarkMode)
+                Assert.Equal(Color.FromArgb(100, 100, 100), f.BackColor)
+                Assert.Equal(Color.FromArgb(30, 30, 30), f.txtValidation.BackColor)
+                Assert.Equal(Color.Yellow, f.txtValidation.ForeColor)
+                Assert.Equal(Color.Red, f.DarkModeHighlightColorBoxes)
+
+                f.cbDarkMode.Checked = False
+                Assert.False(f.DarkMode)
+                Assert.Equal(SystemColors.Window, f.txtValidation.BackColor)
+                Assert.Equal(SystemColors.WindowText, f.txtValidation.ForeColor)
+
+                File.Delete(Path.Combine(dir, "myPersonalDarkModeColors.txt"))
+                f.cbDarkMode.Checked = True
+                Assert.Equal(Color.FromArgb(180, 180, 180), f.BackColor)
+                Assert.Equal(Color.FromArgb(60, 60, 60), f.txtValidation.BackColor)
+                Assert.Equal(Color.White, f.txtValidation.ForeColor)
+            End Using
+        Finally
+            Environment.CurrentDirectory = before
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WatchdogShowsTheHiddenStartWindowOnceNoOtherFormIsOpen()
+        For Each other As Form In Application.OpenForms.Cast(Of Form).ToList()
+            other.Close()
+        Next
+        Using f As New frmStart()
+            f.Show()
+            f.Visible = False
+            Dim until As Date = Date.Now.AddSeconds(8)
+            While Not f.Visible And Date.Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            End While
+            Assert.True(f.Visible)
+            f.Close()
+        End Using
+    End Sub
+
 End Class
