@@ -2,111 +2,86 @@ Public Class AnalysisTests
 
     <Fact>
     Public Sub LoadingADataSetGivesItsSamplesFovsChannelsAndCells()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                Assert.Equal(2, f.IMD.lSMP.Count)
-                Assert.Equal(4, f.IMD.lFOV.Count)
-                Assert.Equal({"A", "B"}, f.IMD.lCHN.Select(Function(c) c.UsrName).ToArray())
-                Assert.Equal(22, f.IMD.lCELL.Count)
-                Assert.Equal(22, f.IMD.lPOLY.Count)
-                ' Each spot of channel B lies inside one of channel A.
-                Assert.Equal(8, f.IMD.lOVL.Count)
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            Assert.Equal(2, f.IMD.lSMP.Count)
+            Assert.Equal(4, f.IMD.lFOV.Count)
+            Assert.Equal({"A", "B"}, f.IMD.lCHN.Select(Function(c) c.UsrName).ToArray())
+            Assert.Equal(22, f.IMD.lCELL.Count)
+            Assert.Equal(22, f.IMD.lPOLY.Count)
+            ' Each spot of channel B lies inside one of channel A.
+            Assert.Equal(8, f.IMD.lOVL.Count)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub CalculateValidCellsAppliesSetSubSetAndOverlapDefinitions()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                Dim cellsOf = Function(chn As Integer) f.IMD.lCELL.Where(Function(c) c.CHNID_fk = chn)
-                f.IMD.lCHN(0).DefSet = "Area>50"
-                f.IMD.lCHN(0).DefSubSet = "Nr_B_Signals>0"
-                f.IMD.lCHN(1).DefSet = "Area>70"
-                CallPrivate(f, "cmdCalculateValidCells_Click", f, EventArgs.Empty)
-                Assert.Equal(14, cellsOf(0).Count(Function(c) c.ValSet))
-                ' No cell of B is in its set, so no cell of A has a B signal.
-                Assert.Equal(0, cellsOf(0).Count(Function(c) c.ValSubSet))
+        InAnalysis(Sub(f, answer)
+            Dim cellsOf = Function(chn As Integer) f.IMD.lCELL.Where(Function(c) c.CHNID_fk = chn)
+            f.IMD.lCHN(0).DefSet = "Area>50"
+            f.IMD.lCHN(0).DefSubSet = "Nr_B_Signals>0"
+            f.IMD.lCHN(1).DefSet = "Area>70"
+            CallPrivate(f, "cmdCalculateValidCells_Click", f, EventArgs.Empty)
+            Assert.Equal(14, cellsOf(0).Count(Function(c) c.ValSet))
+            ' No cell of B is in its set, so no cell of A has a B signal.
+            Assert.Equal(0, cellsOf(0).Count(Function(c) c.ValSubSet))
 
-                f.IMD.lCHN(1).DefSet = "Area>60"
-                CallPrivate(f, "cmdCalculateValidCells_Click", f, EventArgs.Empty)
-                Assert.Equal(8, cellsOf(1).Count(Function(c) c.ValSubSet))
-                Assert.Equal(8, cellsOf(0).Count(Function(c) c.ValSubSet))
-                Assert.All(cellsOf(0).Where(Function(c) c.ValSubSet), Sub(c) Assert.Equal(30.0F, c.pCY, 0))
+            f.IMD.lCHN(1).DefSet = "Area>60"
+            CallPrivate(f, "cmdCalculateValidCells_Click", f, EventArgs.Empty)
+            Assert.Equal(8, cellsOf(1).Count(Function(c) c.ValSubSet))
+            Assert.Equal(8, cellsOf(0).Count(Function(c) c.ValSubSet))
+            Assert.All(cellsOf(0).Where(Function(c) c.ValSubSet), Sub(c) Assert.Equal(30.0F, c.pCY, 0))
 
-                ' An expression Flee cannot compile is reported and nothing is recalculated.
-                f.IMD.lCHN(0).DefSet = "Area>>"
-                Assert.False(f.IMD.CalculateValidCells())
-                Assert.Contains(answer.Messages, Function(m) m.StartsWith("Could not evaluate definiton for A"))
-                Assert.Equal(8, cellsOf(0).Count(Function(c) c.ValSubSet))
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+            ' An expression Flee cannot compile is reported and nothing is recalculated.
+            f.IMD.lCHN(0).DefSet = "Area>>"
+            Assert.False(f.IMD.CalculateValidCells())
+            Assert.Contains(answer.Messages, Function(m) m.StartsWith("Could not evaluate definiton for A"))
+            Assert.Equal(8, cellsOf(0).Count(Function(c) c.ValSubSet))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub EnteringTheFovTabRecalculatesChangedDefinitions()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                f.DlgFOVInfo.Hide()
-                f.TabControl.SelectedIndex = 2
-                f.IMD.lCHN(0).DefSet = "Area>1000"
-                f.cmdCalculateValidCells.BackColor = Color.Yellow
-                f.TabControl.SelectedIndex = 0
-                Assert.Contains(answer.Messages, Function(m) m.StartsWith("Parameters at 'Set Definitions' changed"))
-                Assert.DoesNotContain(f.IMD.lCELL, Function(c) c.CHNID_fk = 0 And c.ValSet)
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            f.DlgFOVInfo.Hide()
+            f.TabControl.SelectedIndex = 2
+            f.IMD.lCHN(0).DefSet = "Area>1000"
+            f.cmdCalculateValidCells.BackColor = Color.Yellow
+            f.TabControl.SelectedIndex = 0
+            Assert.Contains(answer.Messages, Function(m) m.StartsWith("Parameters at 'Set Definitions' changed"))
+            Assert.DoesNotContain(f.IMD.lCELL, Function(c) c.CHNID_fk = 0 And c.ValSet)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub RoiSummaryCountsTheCellsOfTheRoiOwnFov()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                ' Spots 1 and 2 of FOV 0; FOV 1 has cells at the same place.
-                Dim inside = AddRoi(f, 0, 20, 15, 95, 45)
-                Dim empty = AddRoi(f, 1, 140, 100, 155, 115)
-                CallPrivate(f, "cmdRoiReport_Click", f, EventArgs.Empty)
-                Assert.Equal({2, 2}, inside.NrCellsS.ToArray())
-                Assert.Equal({2, 2}, inside.NrCellsSS.ToArray())
-                Assert.All(inside.CellsID_fk, Sub(id) Assert.Equal(0, f.IMD.lCELL(id).FOVID_fk))
-                Assert.Equal({0, 0}, empty.NrCellsS.ToArray())
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            ' Spots 1 and 2 of FOV 0; FOV 1 has cells at the same place.
+            Dim inside = AddRoi(f, 0, 20, 15, 95, 45)
+            Dim empty = AddRoi(f, 1, 140, 100, 155, 115)
+            CallPrivate(f, "cmdRoiReport_Click", f, EventArgs.Empty)
+            Assert.Equal({2, 2}, inside.NrCellsS.ToArray())
+            Assert.Equal({2, 2}, inside.NrCellsSS.ToArray())
+            Assert.All(inside.CellsID_fk, Sub(id) Assert.Equal(0, f.IMD.lCELL(id).FOVID_fk))
+            Assert.Equal({0, 0}, empty.NrCellsS.ToArray())
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub RoiInfoAfterGrayValueStatisticsListsTopBeforeLeft()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                Dim r = AddRoi(f, 0, 20, 15, 95, 45)
-                CallPrivate(f, "cmdCalcROIGrayValues_Click_1", f, EventArgs.Empty)
-                Assert.Equal(2, r.MGV.Count)
-                CallPrivate(f, "cmdShowROIInfo_Click", f, EventArgs.Empty)
-                Dim n As Integer = r.Pinside.Count
-                Assert.InRange(n, 75 * 30, 76 * 31)
-                CallPrivate(f, "cmdShowROIInfo_Click", f, EventArgs.Empty)
-                Assert.Equal(n, r.Pinside.Count)
-                Dim lines = f.txtInfo.Lines
-                Dim head = Array.FindIndex(lines, Function(l As String) l.Contains("ROI_Top"))
-                Dim values = lines(head + 1).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-                Assert.Equal({"15", "20", "95", "45"}, values.Skip(2).ToArray())
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            Dim r = AddRoi(f, 0, 20, 15, 95, 45)
+            CallPrivate(f, "cmdCalcROIGrayValues_Click_1", f, EventArgs.Empty)
+            Assert.Equal(2, r.MGV.Count)
+            CallPrivate(f, "cmdShowROIInfo_Click", f, EventArgs.Empty)
+            Dim n As Integer = r.Pinside.Count
+            Assert.InRange(n, 75 * 30, 76 * 31)
+            CallPrivate(f, "cmdShowROIInfo_Click", f, EventArgs.Empty)
+            Assert.Equal(n, r.Pinside.Count)
+            Dim lines = f.txtInfo.Lines
+            Dim head = Array.FindIndex(lines, Function(l As String) l.Contains("ROI_Top"))
+            Dim values = lines(head + 1).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal({"15", "20", "95", "45"}, values.Skip(2).ToArray())
+        End Sub)
     End Sub
 
 End Class

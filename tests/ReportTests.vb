@@ -19,83 +19,63 @@ Public Class ReportTests
 
     <Fact>
     Public Sub SampleReportCountsAndAveragesPerSample()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                ShowSetMean(f.TReportSMP, "0MGV")
-                CallPrivate(f, "cmdRepGenSMPREP_Click", f, EventArgs.Empty)
-                Dim row = ReportRow(f, "S1")
-                Assert.Equal({"S1", "2", "7", "7", "4", "4"}, row.Take(6).ToArray())
-                Assert.Equal(MeanMgvOfA(f, Function(c) c.SMPID_fk = 0), Double.Parse(row(6)), 3)
-                Assert.Equal(f.txtReport.Text, Clipboard.GetText())
-                Assert.Contains(f.dataGridReport.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(0).Value) = "S1" And CStr(r.Cells(2).Value) = "7")
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            ShowSetMean(f.TReportSMP, "0MGV")
+            CallPrivate(f, "cmdRepGenSMPREP_Click", f, EventArgs.Empty)
+            Dim row = ReportRow(f, "S1")
+            Assert.Equal({"S1", "2", "7", "7", "4", "4"}, row.Take(6).ToArray())
+            Assert.Equal(MeanMgvOfA(f, Function(c) c.SMPID_fk = 0), Double.Parse(row(6)), 3)
+            Assert.Equal(f.txtReport.Text, Clipboard.GetText())
+            Assert.Contains(f.dataGridReport.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(0).Value) = "S1" And CStr(r.Cells(2).Value) = "7")
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub FovReportCountsAndAveragesPerFovWithCountingFrameAndExposureTimes()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                ShowSetMean(f.TReportSMP, "0MGV")
-                f.chkReportShowCF.Checked = True
-                f.chkReportShowET.Checked = True
-                CallPrivate(f, "cmdRepGenFOVREP_Click", f, EventArgs.Empty)
-                Dim row = ReportRow(f, "S1", "001", "002")
-                Assert.Equal({"4", "4", "2", "2"}, row.Skip(3).Take(4).ToArray())
-                Assert.Equal(MeanMgvOfA(f, Function(c) c.FOVID_fk = 1), Double.Parse(row(7)), 3)
-                Assert.Equal({"120", "80", "10", "20"}, row.Skip(8).Take(4).ToArray())
-                Assert.Equal(f.txtReport.Text, Clipboard.GetText())
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            ShowSetMean(f.TReportSMP, "0MGV")
+            f.chkReportShowCF.Checked = True
+            f.chkReportShowET.Checked = True
+            CallPrivate(f, "cmdRepGenFOVREP_Click", f, EventArgs.Empty)
+            Dim row = ReportRow(f, "S1", "001", "002")
+            Assert.Equal({"4", "4", "2", "2"}, row.Skip(3).Take(4).ToArray())
+            Assert.Equal(MeanMgvOfA(f, Function(c) c.FOVID_fk = 1), Double.Parse(row(7)), 3)
+            Assert.Equal({"120", "80", "10", "20"}, row.Skip(8).Take(4).ToArray())
+            Assert.Equal(f.txtReport.Text, Clipboard.GetText())
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub RoiReportCountsTheCellsThatTouchEachRoiOfItsOwnFov()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                ' R0 holds spots 1 and 2 of FOV 0 and cuts spot 3; FOV 1 has cells at the same
-                ' place. R1 lies in an empty corner of FOV 1.
-                AddRoi(f, 0, 20, 15, 128, 45)
-                AddRoi(f, 1, 140, 100, 155, 115)
-                ShowSetMean(f.TReportRoi, "0MGV")
-                CallPrivate(f, "cmdRepGenROIREP_Click", f, EventArgs.Empty)
-                Dim r0 = ReportRow(f, "R0", "cat")
-                Assert.Equal({"3", "3", "2", "2"}, r0.Skip(7).Take(4).ToArray())
-                Assert.Equal(MeanMgvOfA(f, Function(c) c.FOVID_fk = 0), Double.Parse(r0(11)), 3)
-                Assert.Equal({"0", "0", "0", "0"}, ReportRow(f, "R1", "cat").Skip(7).Take(4).ToArray())
-                Assert.Equal(f.txtReport.Text, Clipboard.GetText())
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            ' R0 holds spots 1 and 2 of FOV 0 and cuts spot 3; FOV 1 has cells at the same
+            ' place. R1 lies in an empty corner of FOV 1.
+            AddRoi(f, 0, 20, 15, 128, 45)
+            AddRoi(f, 1, 140, 100, 155, 115)
+            ShowSetMean(f.TReportRoi, "0MGV")
+            CallPrivate(f, "cmdRepGenROIREP_Click", f, EventArgs.Empty)
+            Dim r0 = ReportRow(f, "R0", "cat")
+            Assert.Equal({"3", "3", "2", "2"}, r0.Skip(7).Take(4).ToArray())
+            Assert.Equal(MeanMgvOfA(f, Function(c) c.FOVID_fk = 0), Double.Parse(r0(11)), 3)
+            Assert.Equal({"0", "0", "0", "0"}, ReportRow(f, "R1", "cat").Skip(7).Take(4).ToArray())
+            Assert.Equal(f.txtReport.Text, Clipboard.GetText())
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub CellReportListsTheSetCellsOfTheChosenSampleAndChannel()
-        Using answer As New DialogAnswerer()
-            Dim f = OpenAnalysis(CreateDataSet())
-            Try
-                CallPrivate(f, "cmdRepGenCELLREP_Click", f, EventArgs.Empty)
-                Assert.Contains("Cell Report for CHN: A; Cells: 7; Selection: Set", f.txtReport.Text)
-                Dim listed = f.IMD.lCELL.Where(Function(c) c.CHNID_fk = 0 And c.SMPID_fk = 0).ToList()
-                For Each c In listed
-                    Dim row = ReportRow(f, c.ID.ToString(), "S1")
-                    Assert.Equal(c.MGV, Single.Parse(row(8)), 3)
-                Next
-                Dim mgvs = listed.Select(Function(c) Single.Parse(ReportRow(f, c.ID.ToString(), "S1")(8)))
-                Assert.Equal(MeanMgvOfA(f, Function(c) c.SMPID_fk = 0), mgvs.Average(), 3)
-                Assert.Equal(f.txtReport.Text, Clipboard.GetText())
-            Finally
-                CloseAnalysis(f)
-            End Try
-        End Using
+        InAnalysis(Sub(f, answer)
+            CallPrivate(f, "cmdRepGenCELLREP_Click", f, EventArgs.Empty)
+            Assert.Contains("Cell Report for CHN: A; Cells: 7; Selection: Set", f.txtReport.Text)
+            Dim listed = f.IMD.lCELL.Where(Function(c) c.CHNID_fk = 0 And c.SMPID_fk = 0).ToList()
+            For Each c In listed
+                Dim row = ReportRow(f, c.ID.ToString(), "S1")
+                Assert.Equal(c.MGV, Single.Parse(row(8)), 3)
+            Next
+            Dim mgvs = listed.Select(Function(c) Single.Parse(ReportRow(f, c.ID.ToString(), "S1")(8)))
+            Assert.Equal(MeanMgvOfA(f, Function(c) c.SMPID_fk = 0), mgvs.Average(), 3)
+            Assert.Equal(f.txtReport.Text, Clipboard.GetText())
+        End Sub)
     End Sub
 
 End Class

@@ -56,23 +56,21 @@ Public Class SaveAndMarkerTests
 
     <Fact>
     Public Sub AfterReloadTheMarkersWindowSelectsTheFirstMarkerAndKeepsIt()
+        Dim im3 As String
         Using answer As New DialogAnswerer()
-            Dim im3 = SaveSetWithRoiMarkerAndMark(answer, Nothing)
-            Dim f = OpenAnalysis(im3)
-            Try
-                Dim m As frmMarkers = Global.nspace_obderen.My.MyProject.Forms.frmMarkers
-                m.Show()
-                Assert.Equal(2, f.IMD.selMarkerID)
-                Dim mk = f.IMD.lMarker(0)
-                Assert.Equal("about M2", mk.Description)
-                Assert.Equal(enuShape.Square, mk.Shape)
-                Assert.Equal(Color.Yellow.ToArgb(), mk.Color.ToArgb())
-                CallPrivate(f, "cmdShowMarkerInfo_Click", f, EventArgs.Empty)
-                Assert.Contains("M2", f.txtInfo.Text)
-            Finally
-                CloseAnalysis(f)
-            End Try
+            im3 = SaveSetWithRoiMarkerAndMark(answer, Nothing)
         End Using
+        InAnalysis(Sub(f, answer)
+            Dim m As frmMarkers = Global.nspace_obderen.My.MyProject.Forms.frmMarkers
+            m.Show()
+            Assert.Equal(2, f.IMD.selMarkerID)
+            Dim mk = f.IMD.lMarker(0)
+            Assert.Equal("about M2", mk.Description)
+            Assert.Equal(enuShape.Square, mk.Shape)
+            Assert.Equal(Color.Yellow.ToArgb(), mk.Color.ToArgb())
+            CallPrivate(f, "cmdShowMarkerInfo_Click", f, EventArgs.Empty)
+            Assert.Contains("M2", f.txtInfo.Text)
+        End Sub, im3)
     End Sub
 
 End Class

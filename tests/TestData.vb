@@ -144,4 +144,19 @@ Friend Module TestData
         Return r
     End Function
 
+    ''' <summary>
+    ''' Runs body in the analysis window, opened on im3 or on a new data set, while the dialogs are
+    ''' answered, and closes the window afterwards.
+    ''' </summary>
+    Public Sub InAnalysis(body As Action(Of frmAnalyzeIM, DialogAnswerer), Optional im3 As String = Nothing)
+        Using answer As New DialogAnswerer()
+            Dim f = OpenAnalysis(If(im3, CreateDataSet()))
+            Try
+                body(f, answer)
+            Finally
+                CloseAnalysis(f)
+            End Try
+        End Using
+    End Sub
+
 End Module
