@@ -29,11 +29,15 @@ Partial Public Class frmAnalyzeIM
         End If
     End Sub
 
-    Private Sub myDGSetDef_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles myDGSetDef.CellContentDoubleClick
+    ' The cell's double click opens the dialog, since Mono raises no CellContentDoubleClick for
+    ' text cells; it starts editing the cell, so that edit is ended first. The same holds for
+    ' myDGovlDef below.
+    Private Sub myDGSetDef_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles myDGSetDef.CellDoubleClick
         'phen
         If e.ColumnIndex = 2 Then
             ' "Cancel" leaves the cell alone, "Ok" writes back to the current cell only, and "All"
             ' applies the definition to column 2 in every row.
+            myDGSetDef.EndEdit()
             frmDlgPersonalDefinitons.strDefinition = myDGSetDef.CurrentCell.Value
             frmDlgPersonalDefinitons.strType = "Set"
             frmDlgPersonalDefinitons.ShowDialog()
@@ -45,8 +49,7 @@ Partial Public Class frmAnalyzeIM
 
                 If frmDlgPersonalDefinitons.strReturn = "All" Then
                     For i As Integer = 0 To myDGSetDef.RowCount - 1
-                        myDGSetDef.Rows(i).Cells(2).Selected = True
-                        myDGSetDef.CurrentCell.Value = frmDlgPersonalDefinitons.strDefinition
+                        myDGSetDef.Rows(i).Cells(2).Value = frmDlgPersonalDefinitons.strDefinition
                     Next
                 End If
             End If
@@ -55,6 +58,7 @@ Partial Public Class frmAnalyzeIM
         'Subset
         If e.ColumnIndex = 4 Then
             ' Same rules as the set column, but for the subset definition in column 4.
+            myDGSetDef.EndEdit()
             frmDlgPersonalDefinitons.strDefinition = myDGSetDef.CurrentCell.Value
             frmDlgPersonalDefinitons.strType = "SubSet"
             frmDlgPersonalDefinitons.ShowDialog()
@@ -66,8 +70,7 @@ Partial Public Class frmAnalyzeIM
 
                 If frmDlgPersonalDefinitons.strReturn = "All" Then
                     For i As Integer = 0 To myDGSetDef.RowCount - 1
-                        myDGSetDef.Rows(i).Cells(4).Selected = True
-                        myDGSetDef.CurrentCell.Value = frmDlgPersonalDefinitons.strDefinition
+                        myDGSetDef.Rows(i).Cells(4).Value = frmDlgPersonalDefinitons.strDefinition
                     Next
                 End If
             End If
@@ -88,10 +91,11 @@ Partial Public Class frmAnalyzeIM
         End If
     End Sub
 
-    Private Sub myDGovlDef_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles myDGovlDef.CellContentDoubleClick
+    Private Sub myDGovlDef_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles myDGovlDef.CellDoubleClick
         If e.ColumnIndex = 3 Then
             ' "Cancel" leaves the cell alone, "Ok" writes back to the current cell only, and "All"
             ' applies the definition to column 3 in every row.
+            myDGovlDef.EndEdit()
             frmDlgPersonalDefinitons.strDefinition = myDGovlDef.CurrentCell.Value
             frmDlgPersonalDefinitons.strType = "Overlay"
             frmDlgPersonalDefinitons.ShowDialog()
@@ -103,8 +107,7 @@ Partial Public Class frmAnalyzeIM
 
                 If frmDlgPersonalDefinitons.strReturn = "All" Then
                     For i As Integer = 0 To myDGovlDef.RowCount - 1
-                        myDGovlDef.Rows(i).Cells(3).Selected = True
-                        myDGovlDef.CurrentCell.Value = frmDlgPersonalDefinitons.strDefinition
+                        myDGovlDef.Rows(i).Cells(3).Value = frmDlgPersonalDefinitons.strDefinition
                     Next
                 End If
             End If

@@ -1,5 +1,7 @@
 ''' <summary>
-''' Hides instead of closing, so the caller can read strReturn and strDefinition afterwards. strType
+''' Ends the dialog by its DialogResult, which hides it instead of closing it, so the caller can
+''' read strReturn and strDefinition afterwards (Mono leaves the caller disabled after a plain
+''' Hide). strType
 ''' picks the file "myPersonal" + strType + "Definitions.txt", a relative path.
 ''' </summary>
 Public Class frmDlgPersonalDefinitons
@@ -12,18 +14,18 @@ Public Class frmDlgPersonalDefinitons
     Private Sub ButtonOk_Click(sender As Object, e As EventArgs) Handles ButtonOk.Click
         strDefinition = cbDefinition.Text
         strReturn = "Ok"
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
         strReturn = "Cancel"
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub ButtonAll_Click(sender As Object, e As EventArgs) Handles ButtonAll.Click
         strDefinition = cbDefinition.Text
         strReturn = "All"
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     ''' <summary>

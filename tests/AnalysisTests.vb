@@ -84,4 +84,15 @@ Public Class AnalysisTests
         End Sub)
     End Sub
 
+    <Fact>
+    Public Sub PersonalDefinitionLoadedToAllDefinitionsReachesEveryChannel()
+        InAnalysis(Sub(f, answer)
+            answer.PersonalDefinition = "Area>33"
+            f.myDGSetDef.CurrentCell = f.myDGSetDef.Rows(0).Cells(2)
+            CallPrivate(f, "myDGSetDef_CellContentDoubleClick", f.myDGSetDef, New DataGridViewCellEventArgs(2, 0))
+            Assert.Equal({"Area>33", "Area>33"}, f.IMD.lCHN.Select(Function(c) c.DefSet).ToArray())
+            Assert.Equal("Area>6", f.IMD.lCHN(1).DefSubSet)
+        End Sub)
+    End Sub
+
 End Class

@@ -48,6 +48,8 @@ Friend Module TestData
         Implements IDisposable
         Public DialogPath As String
         Public MessageAnswer As DialogResult = DialogResult.OK
+        ''' <summary>Typed into the personal definitions dialog, which is then left by "Load to all definitions".</summary>
+        Public PersonalDefinition As String
         Public ReadOnly Messages As New List(Of String)
         Private WithEvents Tmr As New Timer With {.Interval = 50}
 
@@ -60,7 +62,10 @@ Friend Module TestData
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                 If Not f.Modal Then Continue For
                 Dim t As Type = f.GetType()
-                If t.Name = "MessageBoxForm" Then
+                If TypeOf f Is frmDlgPersonalDefinitons Then
+                    CType(f, frmDlgPersonalDefinitons).cbDefinition.Text = PersonalDefinition
+                    CType(f, frmDlgPersonalDefinitons).ButtonAll.PerformClick()
+                ElseIf t.Name = "MessageBoxForm" Then
                     Messages.Add(CStr(t.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                     f.DialogResult = MessageAnswer
                 ElseIf t.Name = "DialogForm" Then
