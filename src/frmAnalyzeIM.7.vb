@@ -273,9 +273,10 @@ Partial Public Class frmAnalyzeIM
             MyOutput.AppendFormat("{0,10}", objMark.X)
             MyOutput.AppendFormat("{0,10}", objMark.Y)
             ' The mark's marker is found by its ID.
-            MyOutput.AppendFormat("{0,20}", IMD.lMarker.Find(Function(m) m.ID = objMark.MarkerID_fk).Name)
-            MyOutput.AppendFormat("{0,20}", IMD.lMarker.Find(Function(m) m.ID = objMark.MarkerID_fk).Shape)
-            MyOutput.AppendFormat("{0,50}", IMD.lMarker.Find(Function(m) m.ID = objMark.MarkerID_fk).Description)
+            Dim objMarker As Marker = IMD.lMarker.Find(Function(m) m.ID = objMark.MarkerID_fk)
+            MyOutput.AppendFormat("{0,20}", objMarker.Name)
+            MyOutput.AppendFormat("{0,20}", objMarker.Shape)
+            MyOutput.AppendFormat("{0,50}", objMarker.Description)
             MyOutput.Append(vbCrLf)
             id = id + 1
         Next

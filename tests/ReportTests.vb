@@ -68,11 +68,8 @@ Public Class ReportTests
             CallPrivate(f, "cmdRepGenCELLREP_Click", f, EventArgs.Empty)
             Assert.Contains("Cell Report for CHN: A; Cells: 7; Selection: Set", f.txtReport.Text)
             Dim listed = f.IMD.lCELL.Where(Function(c) c.CHNID_fk = 0 And c.SMPID_fk = 0).ToList()
-            For Each c In listed
-                Dim row = ReportRow(f, c.ID.ToString(), "S1")
-                Assert.Equal(c.MGV, Single.Parse(row(8)), 3)
-            Next
-            Dim mgvs = listed.Select(Function(c) Single.Parse(ReportRow(f, c.ID.ToString(), "S1")(8)))
+            Dim mgvs = listed.Select(Function(c) Single.Parse(ReportRow(f, c.ID.ToString(), "S1")(8))).ToList()
+            Assert.Equal(listed.Select(Function(c) Math.Round(c.MGV, 3)), mgvs.Select(Function(v) Math.Round(v, 3)))
             Assert.Equal(MeanMgvOfA(f, Function(c) c.SMPID_fk = 0), mgvs.Average(), 3)
             Assert.Equal(f.txtReport.Text, Clipboard.GetText())
         End Sub)

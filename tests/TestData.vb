@@ -92,10 +92,6 @@ Friend Module TestData
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
     End Function
 
-    Public Function Field(Of T)(target As Object, name As String) As T
-        Return CType(target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target), T)
-    End Function
-
     ''' <summary>
     ''' Adds a processing channel in tab C as a user does: reference image, method preset, name
     ''' and, with binIndex 0 or more, a binary image.
