@@ -2346,8 +2346,8 @@ PROC_ERROR:
             If AskForDirectory = True Then
                 FO.Description = "Please select your image directory from a local hard disk:"
                 If FO.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-                    ' Cancelling the folder dialog closes the creation form.
-                    frmCreateIM.Close()
+                    ' Cancelling the folder dialog closes the creation form once its Load has ended.
+                    frmCreateIM.BeginInvoke(New MethodInvoker(AddressOf frmCreateIM.Close))
                     Exit Sub
                 End If
             End If

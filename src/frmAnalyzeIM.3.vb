@@ -675,7 +675,8 @@ Partial Public Class frmAnalyzeIM
     Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
         ' YES ends the whole application. NO closes only this analysis window.
         If MessageBox.Show("Press [YES] if you want to exit ACMEtool at all. " & vbCrLf & "Press [NO] if only the metadata analyze window should be closed!", "Exit at all?", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-            Application.Exit()
+            Me.Close()
+            frmStart.Close()
         Else
             Me.Close()
         End If

@@ -21,7 +21,8 @@ Partial Public Class frmAnalyzeIM
 
         If MessageBox.Show("Press [YES] if you want to exit ACMEtool at all. " & vbCrLf &
                            "Press [NO] if only the metadata analyze window should be closed!", "Exit at all?", MessageBoxButtons.YesNo) = DialogResult.Yes Then
-            Application.Exit()
+            Me.Close()
+            frmStart.Close()
         Else
             Me.Close()
         End If

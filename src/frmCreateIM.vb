@@ -269,8 +269,8 @@ Public Class frmCreateIM
             ' A sample checkbox sets only the sample flag; its FOV nodes and their flags are left
             ' unchanged.
             If e.Node.Level = 0 Then 'Selection of Sample
-                _selSMP = myData.lSMP.Find(Function(o) o.ID = CDbl(e.Node.Name))
-                _selSMP.SelUSR = e.Node.Checked
+                Dim chkSMP As SMP = myData.lSMP.Find(Function(o) o.ID = CDbl(e.Node.Name))
+                chkSMP.SelUSR = e.Node.Checked
             End If
 
         End If

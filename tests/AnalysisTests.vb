@@ -95,4 +95,21 @@ Public Class AnalysisTests
         End Sub)
     End Sub
 
+    <Theory>
+    <InlineData("ExitToolStripMenuItem_Click")>
+    <InlineData("ExitWithoutSavingToolStripMenuItem_Click")>
+    Public Sub ExitAnsweredYesClosesTheAnalysisAndTheStartWindow(handler As String)
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim start As frmStart = Global.nspace_obderen.My.MyProject.Forms.frmStart
+        start.Show()
+        InAnalysis(Sub(f, answer)
+            answer.MessageAnswer = DialogResult.Yes
+            CallPrivate(f, handler, f, EventArgs.Empty)
+            Application.DoEvents()
+            Assert.True(f.IsDisposed)
+            Assert.True(start.IsDisposed)
+            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(o) TypeOf o Is frmStart Or TypeOf o Is frmAnalyzeIM)
+        End Sub)
+    End Sub
+
 End Class

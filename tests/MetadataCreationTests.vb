@@ -46,4 +46,39 @@ Public Class MetadataCreationTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CancelInTheFolderDialogClosesTheCreationWindowAndItOpensAgain()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim start As frmStart = Global.nspace_obderen.My.MyProject.Forms.frmStart
+        start.Show()
+        Using answer As New DialogAnswerer()
+            CallPrivate(start, "cmdAnalyzeDirAndSort_Click", start, EventArgs.Empty)
+            Application.DoEvents()
+            Assert.True(start.Visible)
+            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(o) TypeOf o Is frmCreateIM)
+
+            answer.DialogPath = MakeImageFolder()
+            CallPrivate(start, "cmdAnalyzeDirAndSort_Click", start, EventArgs.Empty)
+            Dim f As frmCreateIM = Global.nspace_obderen.My.MyProject.Forms.frmCreateIM
+            Assert.True(f.GetData().DirectoryIsOk)
+            f.Close()
+        End Using
+        start.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SampleCheckBoxSetsThatSampleAndKeepsTheShownFov()
+        Using f As New frmCreateIM(), answer As New DialogAnswerer()
+            CallPrivate(f, "StartNewFolderAnalysis", MakeImageFolder(), False)
+            Dim node As TreeNode = f.tvSMPs.Nodes(1)
+            node.Checked = False
+            CallPrivate(f, "tvSMPs_AfterCheck", f.tvSMPs, New TreeViewEventArgs(node, TreeViewAction.ByMouse))
+            Assert.False(f.GetData().lSMP(1).SelUSR)
+            Assert.True(f.GetData().lSMP(0).SelUSR)
+            f.lbCHNs.SelectedIndex = 1
+            Assert.StartsWith("SMP:001/S1 FOV:001 CHN:B", f.txtStatus.Text)
+            Assert.Empty(answer.Messages)
+        End Using
+    End Sub
+
 End Class

@@ -75,4 +75,21 @@ Public Class ReportTests
         End Sub)
     End Sub
 
+    <Fact>
+    Public Sub SampleSummaryGraphHasASeriesPerChannelWithEachSampleSetCount()
+        InAnalysis(Sub(f, answer)
+            CallPrivate(f, "SampleInfoToolStripMenuItem_Click", f, EventArgs.Empty)
+            Dim g As frmSampleSummary = Global.nspace_obderen.My.MyProject.Forms.frmSampleSummary
+            Assert.Equal({"A", "B"}, g.SMPchart.Series.Select(Function(s) s.Name).ToArray())
+            For c As Integer = 0 To 1
+                Dim chn = c
+                Dim counts = f.IMD.lSMP.Select(Function(s) f.IMD.lCELL.Where(Function(x) x.ValSet And x.SMPID_fk = s.ID And x.CHNID_fk = chn).Count())
+                Assert.Equal({1.0, 2.0}, g.SMPchart.Series(c).Points.Select(Function(p) p.XValue).ToArray())
+                Assert.Equal(counts.Select(Function(n) CDbl(n)).ToArray(), g.SMPchart.Series(c).Points.Select(Function(p) p.YValue).ToArray())
+            Next
+            Assert.Equal(7.0, g.SMPchart.Series(0).Points(0).YValue)
+            g.Close()
+        End Sub)
+    End Sub
+
 End Class

@@ -42,7 +42,7 @@ Friend Module TestData
 
     ''' <summary>
     ''' Runs work while a timer answers each modal dialog it opens: a file or folder dialog gets
-    ''' DialogPath, a message box is answered with MessageAnswer and its text kept in Messages.
+    ''' DialogPath (a folder dialog is cancelled while it is Nothing), a message box is answered with MessageAnswer and its text kept in Messages.
     ''' </summary>
     Public Class DialogAnswerer
         Implements IDisposable
@@ -72,7 +72,7 @@ Friend Module TestData
                     Dim owner As Object = t.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                     If TypeOf owner Is FolderBrowserDialog Then
                         CType(owner, FolderBrowserDialog).SelectedPath = DialogPath
-                        f.DialogResult = DialogResult.OK
+                        f.DialogResult = If(DialogPath Is Nothing, DialogResult.Cancel, DialogResult.OK)
                     ElseIf TypeOf owner Is FileDialog Then
                         Dim fd = GetType(FileDialog)
                         CType(fd.GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), ComboBox).Text = DialogPath
