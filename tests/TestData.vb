@@ -42,7 +42,8 @@ Friend Module TestData
 
     ''' <summary>
     ''' Runs work while a timer answers each modal dialog it opens: a file or folder dialog gets
-    ''' DialogPath (a folder dialog is cancelled while it is Nothing), a message box is answered with MessageAnswer and its text kept in Messages.
+    ''' DialogPath (a folder dialog is cancelled while it is Nothing), a message box is answered
+    ''' with MessageAnswer and its text kept in Messages.
     ''' </summary>
     Public Class DialogAnswerer
         Implements IDisposable
