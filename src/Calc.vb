@@ -274,8 +274,8 @@ Public Class Calc
 		If NormSize = True Or NormOrientation = True Then
 			Dim AN, BN, CN, DN As New List(Of Double)
 			' AN to DN are the same lists as A to D, so the results overwrite the inputs in place.
-			' a10 to d10 are copied before any write. Each harmonic reads all four inputs into AH
-			' to DH before writing.
+			' a10 to d10 and A(0) are copied before any write. Each harmonic reads all four inputs
+			' into AH to DH before writing.
 			AN = A : BN = B : CN = C : DN = D
 			Dim a10 As Double = A(1)
 			Dim b10 As Double = B(1)
@@ -297,8 +297,9 @@ Public Class Calc
 			' for the phase angle.
 			cos_angleNorm = Math.Cos(orientation)
 			sin_angleNorm = Math.Sin(orientation)
-			AN(0) = (cos_angleNorm * A(0) + sin_angleNorm * C(0)) / AH2CH21
-			CN(0) = (cos_angleNorm * C(0) - sin_angleNorm * A(0)) / AH2CH21
+			Dim a00 As Double = A(0)
+			AN(0) = (cos_angleNorm * a00 + sin_angleNorm * C(0)) / AH2CH21
+			CN(0) = (cos_angleNorm * C(0) - sin_angleNorm * a00) / AH2CH21
 			Dim h As Integer
 			For h = 1 To NumberOfHarmonics
 				Dim angleH As Double = angleNorm * h

@@ -1254,9 +1254,10 @@ Public Class Data
         Dim fs As New IO.FileStream(FullFileName, IO.FileMode.Create)
         Dim br As New IO.BinaryWriter(fs)
         ' The field order must match LoadMyDataFromIMFile, and GetMetadataVersionDate reads only
-        ' this first string. Both dates are written with the current culture's ToString.
+        ' this first string. Both dates are written with the current culture's ToString. A loaded
+        ' data set keeps its creation date.
         br.Write(VersionDate.ToString)
-        br.Write(Today.ToString)
+        br.Write(If(DateOfCreation = Nothing, Today, DateOfCreation).ToString)
         br.Write(ValString)
         br.Write(NameOfUser)
         br.Write(CF_offset_Right)
@@ -1441,8 +1442,8 @@ PROC_ERROR:
     Private Sub LoadMyDataFromIMFile(ByRef FullFileName As String)
         Dim fs As New IO.FileStream(FullFileName, IO.FileMode.Open)
         Dim br As New IO.BinaryReader(fs)
-        ' This read is outside the error handler, so an unparseable version date throws to the
-        ' caller.
+        ' An unparseable version date throws to the caller, once the file is closed.
+        On Error GoTo VersionUnreadable
         DateOfVersion = DateTime.Parse(br.ReadString)
         ' From here on, a field the file does not hold skips its assignment and the property keeps
         ' its current value. The streams are still closed.
@@ -1459,6 +1460,10 @@ PROC_ERROR:
         br.Close()
         fs.Close()
         fs.Dispose()
+        Exit Sub
+VersionUnreadable:
+        fs.Close()
+        Throw Err.GetException()
     End Sub
 
     Public Function DoImageProcessing() As Boolean
@@ -1600,7 +1605,7 @@ PROC_ERROR:
                         ' The polygon shares the cell's ID, which is how the overlap test finds a
                         ' cell's outline.
                         PNE.ID = cCellID
-                        PNE.FOVID_FK = CurFOV.ID
+                        PNE.FOVID_FK = sFOV
                         PNE.CHNID_FK = tmp_CurCHN.ID
 
                         ReDim PNE.P(r.ListOuterContour.Count - 1)
@@ -1630,8 +1635,10 @@ PROC_ERROR:
                 ' reports 0 and the last reports 90; 100 is sent after the loop.
                 RaiseEvent UpdateProgres((sFOV) / (lFOVip.Count) * 100)
                 System.Windows.Forms.Application.DoEvents()
-                SaveListOfPoly(lPOLY, Path.Combine(DirMetadata, CurFOV.ID.ToString & "_POLY.DAT"))
-                SaveListOfCells(lCELL, Path.Combine(DirMetadata, CurFOV.ID.ToString & "_CELL.DAT"))
+                ' The FOV files are named by the FOV's position among the processed ones, the ID that
+                ' loading gives it.
+                SaveListOfPoly(lPOLY, Path.Combine(DirMetadata, sFOV.ToString & "_POLY.DAT"))
+                SaveListOfCells(lCELL, Path.Combine(DirMetadata, sFOV.ToString & "_CELL.DAT"))
                 Dim p, q As Integer
                 Dim nCHNip As Integer = lCHNip.Count
                 Dim lOVL As New List(Of OVL)
@@ -1713,13 +1720,13 @@ PROC_ERROR:
                         Next
                     Next
                 End If
-                SaveListOfOVLs(lOVL, Path.Combine(DirMetadata, CurFOV.ID.ToString & "_OVL.DAT"))
+                SaveListOfOVLs(lOVL, Path.Combine(DirMetadata, sFOV.ToString & "_OVL.DAT"))
 
                 Dim CurrentTime1 = sw.ElapsedMilliseconds
-                ' The remaining time is the mean time per finished FOV multiplied by Count - sFOV.
-                ' Example: with 10 FOVs and 20 s elapsed after sFOV 1, this gives 10 s × 9 = 90 s,
-                ' shown as 1.5 minutes.
-                Dim TimeLeft = (CurrentTime1 / (sFOV + 1)) * (lFOVip.Count - 1 - sFOV + 1)
+                ' The remaining time is the mean time per finished FOV multiplied by Count - 1 - sFOV.
+                ' Example: with 10 FOVs and 20 s elapsed after sFOV 1, this gives 10 s × 8 = 80 s,
+                ' shown as 1.3 minutes.
+                Dim TimeLeft = (CurrentTime1 / (sFOV + 1)) * (lFOVip.Count - 1 - sFOV)
                 RaiseEvent UpdateTitle(" Calculating FOV " & sFOV + 1 & " of " & lFOVip.Count - 1 + 1 & ", approximate " & Math.Round(TimeLeft / 60 / 1000, 1).ToString & " minutes to go ...")
                 Application.DoEvents()
 
@@ -2166,6 +2173,15 @@ PROC_ERROR:
             LoadListOfFOV(_lFOV, Path.Combine(DirMetadata, "_FOV.DAT"))
             _lSMP = New List(Of SMP)
             LoadListOfSMP(_lSMP, Path.Combine(DirMetadata, "_SMP.DAT"))
+            ' Samples and FOVs keep the IDs of the creation window, with gaps where some were not
+            ' processed. The analysis indexes lSMP and lFOV by ID, so IDs become positions here.
+            For Each fv As FOV In _lFOV
+                fv.SMPID_fk = _lSMP.FindIndex(Function(o) o.ID = fv.SMPID_fk)
+                fv.ID = _lFOV.IndexOf(fv)
+            Next
+            For Each sm As SMP In _lSMP
+                sm.ID = _lSMP.IndexOf(sm)
+            Next
             _lCHN = New List(Of CHN)
             LoadListOfCHN(_lCHN, Path.Combine(DirMetadata, "_CHN.DAT"))
             ' These files are optional; when a file is absent its list stays empty and RoiInfo
@@ -2256,9 +2272,11 @@ PROC_ERROR:
             If Not ReSave Then
                 For nID = 0 To lFOV.Count - 1
                     Dim curFOV As FOV = _lFOV(nID)
-                    SaveListOfCells(_lCELL, Path.Combine(DirMetadata, _lFOV(nID).ID & "_CELL.DAT"))
-                    SaveListOfOVLs(_lOVL, Path.Combine(DirMetadata, _lFOV(nID).ID & "_OVL.DAT"))
-                    SaveListOfPoly(_lPOLY, Path.Combine(DirMetadata, _lFOV(nID).ID & "_POLY.DAT"))
+                    ' Each FOV file holds only that FOV's cells and polygons, and the overlaps of its cells.
+                    Dim cellsOfFOV As List(Of CELL) = _lCELL.Where(Function(o) o.FOVID_fk = curFOV.ID).ToList
+                    SaveListOfCells(cellsOfFOV, Path.Combine(DirMetadata, _lFOV(nID).ID & "_CELL.DAT"))
+                    SaveListOfOVLs(_lOVL.Where(Function(o) cellsOfFOV.Exists(Function(c) c.ID = o.CELL_A_id)).ToList, Path.Combine(DirMetadata, _lFOV(nID).ID & "_OVL.DAT"))
+                    SaveListOfPoly(_lPOLY.Where(Function(o) o.FOVID_FK = curFOV.ID).ToList, Path.Combine(DirMetadata, _lFOV(nID).ID & "_POLY.DAT"))
                 Next
             End If
         Catch ex As Exception

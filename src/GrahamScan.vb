@@ -41,8 +41,8 @@ Module GrahamScan
 
                 flup.Add(inPoints(i))
 
-                ' Strict < keeps the first of several equally low points.
-                If inPoints(i).Y < stPoint.Y Then
+                ' Of several equally low points the leftmost is taken.
+                If inPoints(i).Y < stPoint.Y OrElse (inPoints(i).Y = stPoint.Y AndAlso inPoints(i).X < stPoint.X) Then
                     stPoint = CType(inPoints(i), PointF)
                     r = i
                 End If
@@ -54,7 +54,7 @@ Module GrahamScan
             Helper.Swap(flup(0), flup(r))
             ' Swap on list elements works because VB copies ByRef property arguments back through
             ' the setter. The sort starts at index 1 so the start point stays first.
-            flup.Sort(1, flup.Count - 1, New FunctionComparer(Of PointF)(Function(a, b) Orientation(stPoint, a, b)))
+            flup.Sort(1, flup.Count - 1, New FunctionComparer(Of PointF)(Function(a, b) Math.Sign(Orientation(stPoint, a, b))))
 
             ' Graham scan
             Dim S As New List(Of PointF)

@@ -639,6 +639,8 @@ Public Class ImageProcessing
         For x = 1 To MaxX - 2
             For y = 1 To MaxY - 2
                 If OutArr(x, y) = 125 Then OutArr(x, y) = 255
+                ' Before growing, maxima are marked 256, a value no grey value takes.
+                If OutArr(x, y) = 255 And Tolerance > 0 Then OutArr(x, y) = 256
             Next
         Next
         If Annotation = True Then
@@ -648,12 +650,12 @@ Public Class ImageProcessing
             'Grow the maxima into neighbours within the tolerance
             GrownPixels = 0
             ' After this first ring, each new pixel holds the grey value of the maximum it joined.
-            ' Nonzero values other than 255 mark pixels whose own neighbours are still to be
+            ' Nonzero values other than 256 mark pixels whose own neighbours are still to be
             ' checked.
             Dim StepNr As Long
             For x = 1 To MaxX - 2
                 For y = 1 To MaxY - 2
-                    If OutArr(x, y) = 255 Then
+                    If OutArr(x, y) = 256 Then
                         ' A neighbour joins only if it is strictly lower than the maximum, at most
                         ' Tolerance lower, still 0 in OutArr and above Background. Example:
                         ' maximum 200 with Tolerance 20 takes neighbours from 180 to 199. The
@@ -701,12 +703,12 @@ Public Class ImageProcessing
             ' Each pass compares against the carried maximum value, not the neighbour's own value,
             ' so a region never takes a pixel more than Tolerance below its peak. The loop ends
             ' after a pass that grows nothing. That pass sets every remaining nonzero pixel to
-            ' 255, so the result is binary.
+            ' 256, and the 256 marks then become 255, so the result is binary.
             Do While GrownPixels > 0
                 GrownPixels = 0
                 For x = 1 To MaxX - 2
                     For y = 1 To MaxY - 2
-                        If OutArr(x, y) <> 0 And Not OutArr(x, y) = 255 Then
+                        If OutArr(x, y) <> 0 And Not OutArr(x, y) = 256 Then
                             If OutArr(x, y) - InArr(x - 1, y - 1) > 0 And OutArr(x, y) - InArr(x - 1, y - 1) <= Tolerance And OutArr(x - 1, y - 1) = 0 And InArr(x - 1, y - 1) > Background Then
                                 OutArr(x - 1, y - 1) = OutArr(x, y)
                                 GrownPixels += 1
@@ -739,9 +741,9 @@ Public Class ImageProcessing
                                 OutArr(x - 1, y) = OutArr(x, y)
                                 GrownPixels += 1
                             End If
-                            ' Setting 255 after the neighbours are checked means each pixel is
+                            ' Setting 256 after the neighbours are checked means each pixel is
                             ' expanded only once.
-                            OutArr(x, y) = 255
+                            OutArr(x, y) = 256
                         End If
                     Next
                 Next
@@ -751,6 +753,11 @@ Public Class ImageProcessing
                 End If
                 StepNr += 1
             Loop
+            For x = 1 To MaxX - 2
+                For y = 1 To MaxY - 2
+                    If OutArr(x, y) = 256 Then OutArr(x, y) = 255
+                Next
+            Next
         End If
     End Sub
     ''' <summary>
@@ -808,7 +815,7 @@ Public Class ImageProcessing
     ''' <summary>
     ''' Separable Gaussian blur. The weight at offset p from the centre is exp(-p²/(2σ²)). With
     ''' KernelSize 5 and Sigma 5 the weights are about 0.92, 0.98, 1, 0.98, 0.92, summing to about
-    ''' 4.81. Each pass divides by KernelSum rounded by CInt, here 5.
+    ''' 4.81. Each pass divides by KernelSum and rounds the result.
     ''' </summary>
     Public Sub GaussFilterSep(ByVal InArr(,) As Integer, ByRef OutArr(,) As Integer, ByVal KernelSize As Integer, ByVal Sigma As Integer)
         If Calc.Math_IsEven(KernelSize) Then KernelSize = KernelSize + 1
@@ -848,7 +855,7 @@ Public Class ImageProcessing
                 For k = HalfKernel To -HalfKernel Step -1
                     Sum += ExArr(x, y - k) * Kernel(k + HalfKernel)
                 Next
-                TmpArr(x, y) = CInt(Sum) \ CInt(KernelSum)
+                TmpArr(x, y) = CInt(Sum / KernelSum)
             Next
         Next
         'Filter in x direction
@@ -858,7 +865,7 @@ Public Class ImageProcessing
                 For k = HalfKernel To -HalfKernel Step -1
                     Sum += TmpArr(x - k, y) * Kernel(k + HalfKernel)
                 Next
-                ResArr(x, y) = CInt(Sum) \ CInt(KernelSum)
+                ResArr(x, y) = CInt(Sum / KernelSum)
             Next
         Next
         ReDim OutArr(MaxX - 1, MaxY - 1)
@@ -1408,6 +1415,8 @@ Public Class ImageProcessing
             Dim j As Integer
             'Pixels in myReg.ListPixelCoordOut1 paintall pixels
             For Each myPoint In myReg.ListPixelCoord
+                ' ListPixelCoord holds image coordinates; the rings use those of the padded arrays.
+                myPoint.Offset(1, 1)
                 ' The three ring steps reach at most three pixels beyond the area, so a 5-pixel
                 ' margin keeps every lookup inside the array.
                 If myPoint.X >= 5 AndAlso myPoint.X <= MaxX - 5 AndAlso myPoint.Y >= 5 AndAlso myPoint.Y <= MaxY - 5 Then
@@ -1450,6 +1459,7 @@ Public Class ImageProcessing
                     For j = -1 To 1
                         If LblArr(myPoint.X + i, myPoint.Y + j) = Nothing AndAlso Not ImgBG(myPoint.X + i, myPoint.Y + j) = Label Then
                             Dim Temp As New Point(myPoint.X + i, myPoint.Y + j)
+                            ImgBG(myPoint.X + i, myPoint.Y + j) = Label
                             myReg.ListPixelCoordOut3.Add(Temp)
                         End If
                     Next
@@ -2268,6 +2278,7 @@ Public Class ImageProcessing
 
         Catch ex As Exception
             MsgBox("Could not open " & FileName & "! " & ex.ToString)
+            Throw
         End Try
         width = myImage.Width
         height = myImage.Height
@@ -2282,6 +2293,7 @@ Public Class ImageProcessing
         myBitmapData = myImage.LockBits(New Rectangle(0, 0, myImage.Width, myImage.Height), ImageLockMode.ReadOnly, PixelFormat.Format32bppRgb)
         Runtime.InteropServices.Marshal.Copy(myBitmapData.Scan0, myData, 0, mysize)
         myImage.UnlockBits(myBitmapData)
+        myImage.Dispose()
         myImage = Nothing
         myBitmapData = Nothing
         myIndex = 0
@@ -2304,11 +2316,11 @@ Public Class ImageProcessing
             For i = 0 To mylimit ' 0.25 Background
                 Sum = Sum + mylist.Item(i)
             Next
-            ImgBG = CSng(Sum / mylimit)
+            ImgBG = CSng(Sum / (mylimit + 1))
             For i = mylimit + 1 To mylist.Count - 1 ' 0.75 
                 Sum = Sum + mylist.Item(i)
             Next
-            ImgMGV = CSng(Sum / mylist.Count - 1)
+            ImgMGV = CSng(Sum / mylist.Count)
         Else
             For y = 0 To height - 1
                 For x = 0 To width - 1
@@ -2347,6 +2359,7 @@ Public Class ImageProcessing
             Next
         Next
         myBitmap.Save(FileName)
+        myBitmap.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the sample standard deviation with n - 1, SEM = SD/√n and CV = SD/mean. Example: 2, 4,

@@ -1527,17 +1527,17 @@ Public Class Report
         If N > 1 Then
             For Each temp In L
                 X += temp
-                ' temp is Single, so temp * temp is rounded to single precision before it is added
-                ' to the Double accumulator.
-                X2 += temp * temp
+                ' The square is taken in double precision.
+                X2 += CDbl(temp) * temp
             Next
             _Sum = X
             ' X holds the sum up to this line and the mean after it, so _Sum must be taken before
             ' the division.
             X /= N
             ' One-pass variance: (sum of squares - N * mean * mean) / (N - 1), with X already
-            ' turned into the mean.
-            X2 = Math.Sqrt((X2 - N * X * X) / (N - 1))
+            ' turned into the mean. Rounding can make it slightly negative for equal values, so it
+            ' is taken as at least 0.
+            X2 = Math.Sqrt(Math.Max(0, (X2 - N * X * X) / (N - 1)))
             _Mean = X
             _SD = X2
         Else

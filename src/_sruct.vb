@@ -45,12 +45,13 @@ Public Class ROI
             Dim grayvalue As New List(Of Integer)
             Dim grayvalue10max As New List(Of Integer)
             Dim grayvalue10min As New List(Of Integer)
-            Dim B As New Bitmap(FFN(i))
-            For Each pt As Point In Pinside
-                ' Only the red channel is read; for a gray image R, G and B are equal. A point
-                ' outside the bitmap makes GetPixel throw.
-                grayvalue.Add(B.GetPixel(pt.X, pt.Y).R)
-            Next
+            Using B As New Bitmap(FFN(i))
+                For Each pt As Point In Pinside
+                    ' Only the red channel is read; for a gray image R, G and B are equal. A point
+                    ' outside the bitmap makes GetPixel throw.
+                    grayvalue.Add(B.GetPixel(pt.X, pt.Y).R)
+                Next
+            End Using
             grayvalue.Sort()
             ' Indices are inclusive. With 101 pixels n is 100, so the darkest tenth is items 0 to
             ' 10 and the brightest is 90 to 100. With no pixels inside, Item(0) throws.
@@ -86,6 +87,7 @@ Public Class ROI
                 End If
             Next
         Next
+        grPath.Dispose()
         performanceTestArray(3) = STP.ElapsedMilliseconds
 
         STP.Stop()

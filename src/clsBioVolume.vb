@@ -9,14 +9,15 @@ Public Class clsBioVolume
             X = Xpos
         End Sub
         ''' <summary>
-        ''' Disc area from the outermost crossings only, so inner crossings of a concave outline are
-        ''' ignored. Crossings 1, 3, 5 give span 4 and area 4 pi. An empty Y throws.
+        ''' Disc volume from the outermost crossings only, so inner crossings of a concave outline
+        ''' are ignored. Crossings 1, 3, 5 give span 4, area 4 pi and, with bin width 2, volume 8 pi.
+        ''' An empty Y throws.
         ''' </summary>
         Public Function CalcVolume() As Double
             Y.Sort()
             yMin = Y(0)
             yMax = Y(Y.Count - 1)
-            Return ((yMax - yMin) / 2) ^ 2 * Math.PI
+            Return ((yMax - yMin) / 2) ^ 2 * Math.PI * Size
         End Function
     End Class
 

@@ -20,6 +20,30 @@ Public Class MetadataCreationTests
     End Sub
 
     <Fact>
+    Public Sub ADataSetWithoutTheFirstSampleAndFovLoadsAndSumsUp()
+        Dim dir As String = MakeImageFolder()
+        Dim im3 As String = Path.Combine(dir, "part.IM3")
+        Using f As New frmCreateIM(), answer As New DialogAnswerer(im3)
+            CallPrivate(f, "StartNewFolderAnalysis", dir, False)
+            f.GetData().lSMP(0).SelUSR = False
+            f.GetData().lFOV(2).SelUSR = False
+            AddChannel(f, 0, "A")
+            CallPrivate(f, "cmdStartImageProcessing_Click", f, EventArgs.Empty)
+            Assert.Equal(1, f.GetData().lSMP(1).ID)
+        End Using
+        InAnalysis(Sub(f, answer)
+            Assert.Equal("S2", Assert.Single(f.IMD.lSMP).Name)
+            Dim fov = Assert.Single(f.IMD.lFOV)
+            Assert.Equal({0, 0, 2}, {fov.ID, fov.SMPID_fk, fov.FOVNr})
+            f.IMD.lCHN(0).DefSet = "Area>0"
+            CallPrivate(f, "cmdCalculateValidCells_Click", f, EventArgs.Empty)
+            f.IMD.doCountingFrameTest()
+            f.IMD.CalculateSummariesOfSMPfromCELLS()
+            Assert.Equal(4, f.IMD.lSMP(0).TotCellSet(0))
+        End Sub, Path.Combine(im3, "part.IM3"))
+    End Sub
+
+    <Fact>
     Public Sub ChannelsAndExposureSlotsFollowTheNameOrderWhateverTheListing()
         Dim dir As String = MakeImageFolder()
         Dim d As New Data

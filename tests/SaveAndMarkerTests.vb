@@ -55,6 +55,17 @@ Public Class SaveAndMarkerTests
     End Sub
 
     <Fact>
+    Public Sub SavingWithTheCellFilesWritesEachFovOwnCells()
+        InAnalysis(Sub(f, answer)
+            f.IMD.SaveDataSetToFiles(Path.Combine(f.IMD.DirMetadata, f.IMD.FNMetadata), False)
+            Dim d As New Data
+            d.LoadDataSetFromFiles(Path.Combine(f.IMD.DirMetadata, f.IMD.FNMetadata))
+            Assert.Equal({22, 22, 8}, {d.lCELL.Count, d.lPOLY.Count, d.lOVL.Count})
+            Assert.Equal(Enumerable.Range(0, 22), d.lCELL.Select(Function(c) c.ID))
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AfterReloadTheMarkersWindowSelectsTheFirstMarkerAndKeepsIt()
         Dim im3 As String
         Using answer As New DialogAnswerer()
