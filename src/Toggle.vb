@@ -12,6 +12,7 @@ Public Class Toggle
             ' nothing.
             If Not _checked.Equals(value) Then
                 _checked = value
+                Invalidate()
                 OnCheckedChanged()
             End If
         End Set
@@ -25,7 +26,7 @@ Public Class Toggle
     Public Delegate Sub CheckedChangedEventHandler(sender As Object, e As EventArgs)
 
     ''' <summary>
-    ''' The Checked setter does not repaint, so a click has to invalidate here.
+    ''' The Checked setter repaints the control.
     ''' </summary>
     Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
         [Checked] = Not [Checked]

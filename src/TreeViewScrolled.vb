@@ -201,6 +201,8 @@ Public Class TreeViewScrolled
         If e.KeyCode = Keys.M Then
             frmAnalyzeIM.ToggleChannelView(6, 0)
         End If
+        ' The letter shortcuts, all letters but P, must not reach the tree's type-ahead search.
+        If e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z And e.KeyCode <> Keys.P Then e.SuppressKeyPress = True
         If e.KeyCode = Keys.Escape Then
             ' Only the zoom is compared. If it differs from the saved frame, the saved pan and
             ' zoom come back. Otherwise the view resets to the origin at the default zoom, and

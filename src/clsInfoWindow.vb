@@ -1,6 +1,5 @@
 ''' <summary>
-''' Tool window kept on top. HideInfo closes the form, and closing a form opened with Show disposes
-''' it, so ShowInfo cannot be used again afterwards.
+''' Tool window kept on top. HideInfo hides the form, so ShowInfo can show it again.
 ''' </summary>
 Public Class clsInfoWindow
 
@@ -35,7 +34,7 @@ Public Class clsInfoWindow
 
     Public Sub HideInfo()
 
-        frmInfo.Close()
+        frmInfo.Hide()
 
     End Sub
 

@@ -9,15 +9,16 @@ Public Class frmCreateIM
     Private MoveToList As New List(Of String)
     Private Sub BuildUpTree()
         Try
-            ' Index 0 requires at least one channel, sample and FOV. With an empty list the empty
-            ' Catch leaves the tree unbuilt and shows no message.
+            ' Index 0 requires at least one channel, sample and FOV. With an empty list the tree
+            ' stays unbuilt and the error is shown.
             _selCHN = myData.lCHN(0)
             _selSMP = myData.lSMP(0)
             _selFOV = myData.lFOV(0)
             myData.GetTreeAndCHNlb_IM_Creation(tvSMPs, lbCHNs)
             ShowSelectedImage()
             Text = myData.DirImages
-        Catch
+        Catch ex As Exception
+            MsgBox("Could not build the sample tree: " & ex.Message)
         End Try
 
     End Sub
@@ -74,7 +75,10 @@ Public Class frmCreateIM
         ' keeps the previous image's details.
         If File.Exists(pn) Then
             Try
+                ' The image shown before is disposed, so its file is not kept open.
+                Dim shown As Image = pbSort.Image
                 pbSort.Image = Image.FromFile(pn)
+                If shown IsNot Nothing Then shown.Dispose()
             Catch ex As Exception
                 MsgBox(pn & " is not a valid image. get rid of it! (" & ex.ToString & ")")
                 Exit Sub
@@ -173,7 +177,7 @@ Public Class frmCreateIM
         myData = New Data
         myData.AnalyzeDirectory(Folder, AskForDirectory)
         txtReport.Text = myData.DirectoryStatus
-        TabControl.TabPages(0).Select()
+        TabControl.SelectedIndex = 0
         ' Tree and processing boxes are built only for a folder that passed the directory check,
         ' while the report is shown in either case.
         If myData.DirectoryIsOk = True Then
@@ -237,6 +241,8 @@ Public Class frmCreateIM
 
     Private Sub lbCHNs_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lbCHNs.SelectedIndexChanged
         ' This lookup assumes each channel's ID equals its position in lbCHNs.
+        ' MoveFilesAndReload clears the list after dropping the data.
+        If myData Is Nothing Then Exit Sub
         _selCHN = myData.lCHN.Find(Function(o) o.ID = lbCHNs.SelectedIndex)
         ShowSelectedImage()
     End Sub
@@ -400,6 +406,7 @@ Public Class frmCreateIM
         myData = Nothing
         tvSMPs.Nodes.Clear()
         lbCHNs.Items.Clear()
+        If pbSort.Image IsNot Nothing Then pbSort.Image.Dispose()
         pbSort.Image = Nothing
         Application.DoEvents()
         Application.DoEvents()

@@ -29,7 +29,8 @@ Public Class frmDlgInfo
         ' Copy-and-close applies only to a window titled "Valid keywords", the title passed to
         ' New.
         If Me.Text = "Valid keywords" Then
-            Clipboard.SetText(txtInfo.SelectedText)
+            ' The clipboard takes no empty text.
+            If txtInfo.SelectedText <> "" Then Clipboard.SetText(txtInfo.SelectedText)
             DoShow = False
             Me.Hide()
         End If

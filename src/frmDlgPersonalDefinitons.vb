@@ -29,10 +29,12 @@ Public Class frmDlgPersonalDefinitons
     End Sub
 
     ''' <summary>
-    ''' Activated runs on every show, so the list is reloaded from the file each time. A missing or
-    ''' unreadable file jumps to L0 and leaves the list empty or partial.
+    ''' Runs each time the dialog is shown, not when it is activated again, so the list is
+    ''' reloaded from the file on every show and typed text stays. A missing or unreadable file
+    ''' jumps to L0 and leaves the list empty or partial.
     ''' </summary>
-    Private Sub frmDlgPersonalDefinitons_Activated(sender As Object, e As EventArgs) Handles Me.Activated
+    Private Sub frmDlgPersonalDefinitons_Activated(sender As Object, e As EventArgs) Handles Me.VisibleChanged
+        If Not Visible Then Exit Sub
         Dim filestream As System.IO.StreamReader
         cbDefinition.Items.Clear()
         On Error GoTo L0

@@ -3,8 +3,8 @@ Public Class frmDlgRoi
 
     Private Sub frmDlgRoi_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Me.AcceptButton = cmdOK
-        ' Escape clicks Remove, so dismissing the dialog with Escape deletes the region.
-        Me.CancelButton = cmdRemove
+        ' Escape clicks OK, so dismissing the dialog with Escape keeps the region.
+        Me.CancelButton = cmdOK
         UpdateDefaultButton()
         Me.Show()
         Me.Focus()
@@ -58,12 +58,12 @@ Public Class frmDlgRoi
         frmAnalyzeIM.IMD.lROI(RoiID).Name = txtName.Text
         Dim cat As String
         ' With nothing selected, SelectedItem.ToString throws; the region then gets "nothing",
-        ' which is appended to the category list.
+        ' which is appended to the category list once.
         Try
             cat = lbCategory.SelectedItem.ToString
         Catch ex As Exception
             cat = "nothing"
-            frmAnalyzeIM.IMD.RoiInfo.Categories.Add(cat)
+            If Not frmAnalyzeIM.IMD.RoiInfo.Categories.Contains(cat) Then frmAnalyzeIM.IMD.RoiInfo.Categories.Add(cat)
         End Try
 
         frmAnalyzeIM.IMD.lROI(RoiID).Category = cat

@@ -53,6 +53,7 @@ Public Class frmMarkers
     End Sub
 
     Private Sub cmdMarkerUpdate_Click(sender As Object, e As EventArgs) Handles cmdMarkerUpdate.Click
+        If Not frmAnalyzeIM.IMD.lMarker.Exists(Function(o) o.ID = frmAnalyzeIM.IMD.selMarkerID) Then MsgBox("Add a marker first ...")
         UpdateMarkersFromGUI()
     End Sub
 
@@ -98,6 +99,7 @@ Public Class frmMarkers
         AddMarker()
     End Sub
     Private Sub cmdMarkerDelete_Click(sender As Object, e As EventArgs) Handles cmdMarkerDelete.Click
+        If lbMarkers.SelectedItem Is Nothing Then Exit Sub
         Dim selectedName As String = lbMarkers.SelectedItem.ToString
         Dim selectedMarker As Marker = frmAnalyzeIM.IMD.lMarker.Find(Function(o) o.Name = selectedName)
         ' The query runs only when Count is called, so the count shown is taken before any mark is
@@ -118,8 +120,10 @@ Public Class frmMarkers
                 frmAnalyzeIM.IMD.selMarkerID = frmAnalyzeIM.IMD.lMarker(0).ID
             End If
         End If
-        ' Also runs when the user answers No.
+        ' Also runs when the user answers No. After a deletion the controls first show the marker
+        ' now selected, so the deleted marker's values are not written into it.
         UpdateMarkersFromList()
+        If Not frmAnalyzeIM.IMD.lMarker.Contains(selectedMarker) And lbMarkers.SelectedIndex >= 0 Then lbMarkers_Click(lbMarkers, EventArgs.Empty)
         UpdateMarkersFromGUI()
     End Sub
 
@@ -134,6 +138,7 @@ Public Class frmMarkers
 
 
     Private Sub lbMarkers_Click(sender As Object, e As EventArgs) Handles lbMarkers.Click
+        If lbMarkers.SelectedItem Is Nothing Then Exit Sub
         Dim m = frmAnalyzeIM.IMD.lMarker.Find(Function(o) o.Name = lbMarkers.SelectedItem.ToString)
         frmAnalyzeIM.IMD.selMarkerID = m.ID
         txtMarkerDescription.Text = m.Description

@@ -82,6 +82,8 @@ Public Class frmMsg
         FontM = New Font("Arial", 11, FontStyle.Bold)
         FontS = New Font("Arial", 10, FontStyle.Bold)
         Me.DoubleBuffered = True
+        ' Keys reach the form's KeyDown even while its button has the focus.
+        Me.KeyPreview = True
         Me.Width = W
         Me.Height = H
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
@@ -174,7 +176,8 @@ Public Class frmMsg
             ' After Cycle ticks the circle restarts elsewhere at diameter 2; with Speed 2 and
             ' Cycle 100 it reaches 202 before restarting.
             If Cnt(I) = Cycle(I) Then
-                Rnd1 = New Random(Now.Millisecond)
+                ' The circle index is added to the seed, so circles restarting in one tick scatter.
+                Rnd1 = New Random(Now.Millisecond + I)
                 P(I) = New Point(Rnd1.Next(0, W), Rnd1.Next(0, H))
                 R(I) = 2
                 Cnt(I) = 0
@@ -188,6 +191,24 @@ Public Class frmMsg
         End If
         ' Repaints the form from the updated bitmap.
         Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' However the form is closed, its timers stop and its drawing objects are released.
+    ''' </summary>
+    Private Sub frmMsg_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        TClose.Dispose()
+        TAni.Dispose()
+        Me.BackgroundImage = Nothing
+        G.Dispose()
+        B.Dispose()
+        BR.Dispose()
+        For Each circlePen As Pen In Pen
+            circlePen.Dispose()
+        Next
+        FontB.Dispose()
+        FontM.Dispose()
+        FontS.Dispose()
     End Sub
 
     Private Sub cmdCloseMessage_Click(sender As Object, e As EventArgs) Handles cmdCloseMessage.Click

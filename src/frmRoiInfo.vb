@@ -61,6 +61,11 @@ Public Class frmRoiInfo
             Exit Sub
         End If
 
+        If txtRoiInfoCat.Text = "" Then
+            MsgBox("Please enter a category name into the textfield above ...")
+            Exit Sub
+        End If
+
         Dim oldname As String = lbRoiInfoCat.SelectedItem.ToString
         Dim newname As String = txtRoiInfoCat.Text
 

@@ -151,7 +151,8 @@ Public Class frmStart
         ' folder (source path plus "_converted"), so copies are never picked up again by this
         ' loop.
         For Each strSrcFFN In System.IO.Directory.GetFiles(strSrcFolder, "*.*", IO.SearchOption.TopDirectoryOnly)
-            If strSrcFFN.ToLower.EndsWith(".jpg") Or strSrcFFN.ToLower.EndsWith(".jpeg") Then
+            ' A name shorter than SS_FF_C does not follow the old pattern and is left out.
+            If (strSrcFFN.ToLower.EndsWith(".jpg") Or strSrcFFN.ToLower.EndsWith(".jpeg")) And System.IO.Path.GetFileNameWithoutExtension(strSrcFFN).Length >= 7 Then
                 'file processing tasks: copy to _convert with new image filename, add filename info to txtvalidation                   
                 SS = System.IO.Path.GetFileNameWithoutExtension(strSrcFFN).Substring(0, 2)
                 FF = System.IO.Path.GetFileNameWithoutExtension(strSrcFFN).Substring(3, 2)
@@ -251,12 +252,12 @@ Public Class frmStart
 
                 Dim numline As Integer = 0
                 Dim file As System.IO.StreamReader
-                ' From here on, any error (unreadable file, more than five lines overflowing
-                ' strArray(0 To 4), a value FromArgb rejects) jumps to catchFileNotReadable. Dark
-                ' mode is still applied there, using whatever colors were set before the error.
+                ' From here on, any error (unreadable file, a value FromArgb rejects) jumps to
+                ' catchFileNotReadable. Dark mode is still applied there, using whatever colors
+                ' were set before the error. Lines after the fifth are not read.
                 On Error GoTo catchFileNotReadable
                 file = My.Computer.FileSystem.OpenTextFileReader("myPersonalDarkModeColors.txt")
-                While file.Peek() >= 0
+                While file.Peek() >= 0 And numline <= UBound(strArray)
                     strArray(numline) = file.ReadLine
                     Application.DoEvents()
                     numline += 1
@@ -296,6 +297,10 @@ Public Class frmStart
 ' Also reached by normal fall-through, so the file path, the defaults path and the error path all
 ' apply the colors below.
 catchFileNotReadable:
+            ' A color that a control rejects, such as the transparent one of an unknown color
+            ' name, is skipped.
+            On Error GoTo -1
+            On Error Resume Next
             DarkMode = True
 
             Me.BackColor = DarkModeBackColorWindow

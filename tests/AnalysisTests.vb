@@ -85,6 +85,45 @@ Public Class AnalysisTests
     End Sub
 
     <Fact>
+    Public Sub EscapeInTheRoiDialogKeepsTheRoi()
+        InAnalysis(Sub(f, answer)
+            Dim r = AddRoi(f, 0, 20, 15, 95, 45)
+            f.selROIIndex = r.ID
+            Dim d As frmDlgRoi = Global.nspace_obderen.My.MyProject.Forms.frmDlgRoi
+            d.Show()
+            CallPrivate(d, "ProcessDialogKey", Keys.Escape)
+            Assert.False(r.deleted)
+            Assert.True(r.Valid)
+            d.Close()
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LetterShortcutsInTheTreeStayOutOfItsSearch()
+        InAnalysis(Sub(f, answer)
+            Dim tv = CType(GetType(frmAnalyzeIM).GetField("myTV", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), TreeViewScrolled)
+            Dim key As New KeyEventArgs(Keys.A)
+            tv.EventKeyDown(tv, key)
+            Assert.True(key.SuppressKeyPress)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InfoAndDefinitionDialogsKeepWhatIsNotChosen()
+        Using d As New frmDlgInfo("Valid keywords")
+            d.txtInfo.Text = ""
+            CallPrivate(d, "txtInfo_DoubleClick", d.txtInfo, EventArgs.Empty)
+        End Using
+        Using d As New frmDlgPersonalDefinitons With {.strDefinition = "Area>1"}
+            d.Show()
+            Assert.Equal("Area>1", d.cbDefinition.Text)
+            d.cbDefinition.Text = "Area>2"
+            CallPrivate(d, "OnActivated", EventArgs.Empty)
+            Assert.Equal("Area>2", d.cbDefinition.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PersonalDefinitionLoadedToAllDefinitionsReachesEveryChannel()
         InAnalysis(Sub(f, answer)
             answer.PersonalDefinition = "Area>33"

@@ -55,6 +55,31 @@ Public Class SaveAndMarkerTests
     End Sub
 
     <Fact>
+    Public Sub DeletingAMarkerLeavesTheNextOneAsItWas()
+        InAnalysis(Sub(f, answer)
+            Dim m As frmMarkers = Global.nspace_obderen.My.MyProject.Forms.frmMarkers
+            m.Show()
+            ' With no marker, Delete and a click on the list do nothing.
+            CallPrivate(m, "cmdMarkerDelete_Click", m, EventArgs.Empty)
+            CallPrivate(m, "lbMarkers_Click", m.lbMarkers, EventArgs.Empty)
+            For Each c In {Color.Yellow, Color.Red}
+                m.txtMarkerName.Text = c.Name
+                m.txtMarkerDescription.Text = "about " & c.Name
+                m.pbMarkerColor.BackColor = c
+                CallPrivate(m, "AddMarker")
+            Next
+            m.lbMarkers.SelectedIndex = 0
+            CallPrivate(m, "lbMarkers_Click", m.lbMarkers, EventArgs.Empty)
+            answer.MessageAnswer = DialogResult.Yes
+            CallPrivate(m, "cmdMarkerDelete_Click", m, EventArgs.Empty)
+            Dim red = Assert.Single(f.IMD.lMarker)
+            Assert.Equal({"Red", "about Red"}, {red.Name, red.Description})
+            Assert.Equal(Color.Red.ToArgb(), red.Color.ToArgb())
+            m.Close()
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SavingWithTheCellFilesWritesEachFovOwnCells()
         InAnalysis(Sub(f, answer)
             f.IMD.SaveDataSetToFiles(Path.Combine(f.IMD.DirMetadata, f.IMD.FNMetadata), False)

@@ -34,6 +34,12 @@ Public Class StartTests
                 Assert.Equal(SystemColors.Window, f.txtValidation.BackColor)
                 Assert.Equal(SystemColors.WindowText, f.txtValidation.ForeColor)
 
+                ' An unknown color name gives a transparent color, which the window cannot take.
+                File.WriteAllLines(Path.Combine(dir, "myPersonalDarkModeColors.txt"), {"Foo", "30", "Yellow", "Red"})
+                f.cbDarkMode.Checked = True
+                Assert.Equal(Color.FromArgb(30, 30, 30), f.txtValidation.BackColor)
+                f.cbDarkMode.Checked = False
+
                 File.Delete(Path.Combine(dir, "myPersonalDarkModeColors.txt"))
                 f.cbDarkMode.Checked = True
                 Assert.Equal(Color.FromArgb(180, 180, 180), f.BackColor)
@@ -43,6 +49,20 @@ Public Class StartTests
         Finally
             Environment.CurrentDirectory = before
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub BatchConversionCopiesOldNamesAndPassesOverShortOnes()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "acme_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        For Each name In {"1.jpg", "12_34_A.jpg"}
+            File.WriteAllText(Path.Combine(dir, name), "x")
+        Next
+        Using f As New frmStart(), answer As New DialogAnswerer(dir)
+            CallPrivate(f, "BatchconvertSSFFCImagesToSSSFFFstrCHNstrSMPTImagesToolStripMenuItem_Click", f, EventArgs.Empty)
+            Assert.Equal({"done! 1 filenames converted"}, answer.Messages)
+        End Using
+        Assert.True(File.Exists(Path.Combine(dir & "_converted", "012_034_A_S12_0.jpg")))
     End Sub
 
     <Fact>
