@@ -105,7 +105,7 @@ Partial Public Class frmAnalyzeIM
         Catch ex As Exception
             ' Any error is only reported in the menu text box. If it happens before the last line,
             ' frmStart stays visible as well.
-            txtMenuInfo.Text = "ERROR at frmAnalyzeIM_Load"
+            txtMenuInfo.Text = "ERROR at frmAnalyzeIM_Load: " & ex.Message
         End Try
 
     End Sub

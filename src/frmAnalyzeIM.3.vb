@@ -94,7 +94,7 @@ Partial Public Class frmAnalyzeIM
             myG.CompositingMode = CompositingMode.SourceOver
             myG.CompositingQuality = CompositingQuality.HighSpeed
 
-            If StartFFN = "" Then Application.Exit()
+            If StartFFN = "" Then Application.Exit() : Exit Sub
 
             IMD = New Data
             IMD.LoadDataSetFromFiles(StartFFN)
@@ -152,7 +152,8 @@ Partial Public Class frmAnalyzeIM
             Me.DrawImg()
             frmStart.ProgressBar.Visible = False
         Catch ex As Exception
-            txtMenuInfo.Text = "ERROR at StartIMDAnalysis"
+            txtMenuInfo.Text = "ERROR at StartIMDAnalysis: " & ex.Message
+            frmStart.ProgressBar.Visible = False
         End Try
 
     End Sub
@@ -180,7 +181,10 @@ Partial Public Class frmAnalyzeIM
                 ' The image file is reloaded only when the file name changes. IMGw and IMGh always
                 ' come from the last file loaded.
                 If ImgFFN <> ImgFFNold Then
+                    ' The image loaded before is disposed once the new one is in place.
+                    Dim shownImg As Image = myImg
                     myImg = Bitmap.FromFile(ImgFFN)
+                    If shownImg IsNot Nothing Then shownImg.Dispose()
                     elapsedTime = stpw.ElapsedMilliseconds
 
                     IMGw = myImg.Width
@@ -204,7 +208,11 @@ Partial Public Class frmAnalyzeIM
                             myZoomBoxFactor = myZoomBoxFactorT
                             ' The bitmap covers the whole image at the combined zoom. For example,
                             ' a 2000x1500 image at IMGzoom 0.5 and factor 4 needs 4000x3000 px.
-                            myBzoom = New Bitmap(IMGzoom * myZoomBoxFactorT * IMGw, IMGzoom * myZoomBoxFactorT * IMGh, Graphics.FromHwnd(IntPtr.Zero))
+                            ' The zoom bitmap and Graphics of the last draw are released; a bitmap still
+                            ' shown in the zoom box is released when the box takes the new one.
+                            If myGzoom IsNot Nothing Then myGzoom.Dispose()
+                            If myBzoom IsNot Nothing AndAlso myBzoom IsNot myPBzoom.Image Then myBzoom.Dispose()
+                            myBzoom = New Bitmap(IMGzoom * myZoomBoxFactorT * IMGw, IMGzoom * myZoomBoxFactorT * IMGh, myG)
 
                             myGzoom = Graphics.FromImage(myBzoom)
                             myGzoom.SmoothingMode = SmoothingMode.HighQuality
@@ -221,6 +229,7 @@ Partial Public Class frmAnalyzeIM
                         Else
                             If (myGzoom IsNot Nothing) Then
                                 myGzoom.Dispose()
+                                myGzoom = Nothing
                             End If
                         End If
                     End Using
@@ -234,7 +243,9 @@ Partial Public Class frmAnalyzeIM
                         If myZoomBoxFactorT > myMaxZoomBoxFactor Then myZoomBoxFactorT = myMaxZoomBoxFactor
                         If myZoomBoxFactorT < 1.0F Then myZoomBoxFactorT = 1.0F
                         myZoomBoxFactor = myZoomBoxFactorT
-                        myBzoom = New Bitmap(IMGzoom * myZoomBoxFactorT * IMGw, IMGzoom * myZoomBoxFactorT * IMGh, Graphics.FromHwnd(IntPtr.Zero))
+                        If myGzoom IsNot Nothing Then myGzoom.Dispose()
+                        If myBzoom IsNot Nothing AndAlso myBzoom IsNot myPBzoom.Image Then myBzoom.Dispose()
+                        myBzoom = New Bitmap(IMGzoom * myZoomBoxFactorT * IMGw, IMGzoom * myZoomBoxFactorT * IMGh, myG)
 
                         myGzoom = Graphics.FromImage(myBzoom)
                         myGzoom.SmoothingMode = SmoothingMode.HighQuality
@@ -248,6 +259,7 @@ Partial Public Class frmAnalyzeIM
                     Else
                         If (myGzoom IsNot Nothing) Then
                             myGzoom.Dispose()
+                            myGzoom = Nothing
                         End If
                     End If
 
@@ -278,20 +290,21 @@ Partial Public Class frmAnalyzeIM
                 myPBzoom.Visible = False
             End If
 
-            ' Each zoom overlay is guarded by the same condition that created myGzoom just above.
-            ' Otherwise they would draw on a disposed Graphics.
-            If IMD.RoiInfo.ShowRoi And myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly Then
+            ' Each zoom overlay is guarded by the same condition that created myGzoom just above,
+            ' and by myGzoom itself, which a disposing draw sets to Nothing. Otherwise they would
+            ' draw on a disposed Graphics when the image could not be loaded.
+            If IMD.RoiInfo.ShowRoi And myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly And myGzoom IsNot Nothing Then
                 Call DrawROIs(myGzoom, myZoomBoxFactorT)
             End If
-            If IMD.flgDrawMarker And myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly Then
+            If IMD.flgDrawMarker And myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly And myGzoom IsNot Nothing Then
                 Call DrawMarker(myGzoom)
             End If
 
-            If myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly Then
+            If myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly And myGzoom IsNot Nothing Then
                 Call DrawCells(myGzoom, myZoomBoxFactorT)
             End If
 
-            If myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly Then
+            If myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly And myGzoom IsNot Nothing Then
                 Call DrawCountingFrame(myGzoom, myZoomBoxFactorT)
             End If
 
@@ -308,6 +321,7 @@ Partial Public Class frmAnalyzeIM
                 If myObject = enumObject.mCell And NewPoly Then
 
                     If DlgCellInfo.chkBox.Checked Then
+                        If myPBzoom.Image IsNot Nothing AndAlso myPBzoom.Image IsNot myBzoom Then myPBzoom.Image.Dispose()
                         myPBzoom.Image = CType(myBzoom, Image)
                         myPBzoom.Left = Me.Width - 213
                         myPBzoom.Top = 58
@@ -420,6 +434,11 @@ Partial Public Class frmAnalyzeIM
             End If
 
         Next R
+        myPenR.Dispose()
+        myPenI.Dispose()
+        myFont.Dispose()
+        myBrushW.Dispose()
+        myBrushB.Dispose()
     End Sub
 
     Private Sub DrawMarker(ByRef myG As Graphics)
@@ -481,6 +500,8 @@ Partial Public Class frmAnalyzeIM
                             myG.DrawString(IMD.lMarker(i).Name, myFont, myBrushB, CSng(myX - r - 1), CSng(myY + r - 1))
                             myG.DrawString(IMD.lMarker(i).Name, myFont, myBrushW, CSng(myX - r), CSng(myY + r))
                         End If
+                        myPen.Dispose()
+                        myBrush.Dispose()
                     End If
 
                 Next

@@ -414,8 +414,9 @@ Partial Public Class frmAnalyzeIM
     End Sub
 
     Private Sub myDGchn_CellMouseUp(sender As Object, e As DataGridViewCellMouseEventArgs) Handles myDGchn.CellMouseUp
-        ' Column 1 opens the colour dialog; column 2 selects the channel.
-        If e.ColumnIndex = 1 Then
+        ' Column 1 opens the colour dialog; column 2 selects the channel. The header row has
+        ' index -1 and no channel.
+        If e.ColumnIndex = 1 And e.RowIndex >= 0 Then
 
             IMD.lCHN(e.RowIndex).SetColorByDlg()
             myDGchn_UpdateColors()

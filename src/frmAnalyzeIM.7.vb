@@ -84,9 +84,9 @@ Partial Public Class frmAnalyzeIM
             End If
 
         Catch ex As Exception
-            ' The message appears only when every field, including InnerException, is set.
-            ' Exceptions without an inner exception are swallowed with no notice.
-            If Not ex Is Nothing AndAlso Not ex.Message Is Nothing AndAlso Not ex.Source Is Nothing AndAlso Not ex.TargetSite Is Nothing AndAlso Not ex.TargetSite.Name Is Nothing AndAlso Not ex.InnerException Is Nothing AndAlso Not ex.InnerException.Message Is Nothing Then
+            ' The message appears when every field but InnerException is set; a missing inner
+            ' exception leaves its message empty.
+            If Not ex Is Nothing AndAlso Not ex.Message Is Nothing AndAlso Not ex.Source Is Nothing AndAlso Not ex.TargetSite Is Nothing AndAlso Not ex.TargetSite.Name Is Nothing Then
 
                 MsgBox("If you see this an error occured, most likely on the try to load a metadatfile and its corresponding images." & vbCrLf _
                      & "However, in many cases this error can be ignored and ACMEtool will still work like expected." & vbCrLf _
@@ -95,7 +95,7 @@ Partial Public Class frmAnalyzeIM
                      & "Message: " & ex.Message & vbCrLf _
                      & "Source: " & ex.Source & vbCrLf _
                      & "Target: " & ex.TargetSite.Name & vbCrLf _
-                     & "InnerExeptionMessage: " & ex.InnerException.Message & "Error at TabControl_SelectedIndexChanged")
+                     & "InnerExeptionMessage: " & If(ex.InnerException Is Nothing, "", ex.InnerException.Message) & "Error at TabControl_SelectedIndexChanged")
             End If
 
         End Try
@@ -104,9 +104,10 @@ Partial Public Class frmAnalyzeIM
     Private Sub SelectSamplesContainingToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SelectSamplesContainingToolStripMenuItem.Click
         Dim query As String
 
-        ' InputBox returns an empty string on Cancel, so Cancel passes the same query as the "all"
-        ' handlers below.
+        ' InputBox returns an empty string on Cancel, which would select all samples, so nothing is
+        ' done then.
         query = InputBox("Enter a query ...", "Select samples with names containing ...")
+        If query = "" Then Exit Sub
         IMD.SelectMoveSamples(myTV, False, True, True, IMD.DirImages, query, MoveFromList, MoveToList)
     End Sub
 
@@ -118,6 +119,7 @@ Partial Public Class frmAnalyzeIM
         Dim query As String
 
         query = InputBox("Enter a query ...", "Select samples with names containing ...")
+        If query = "" Then Exit Sub
         IMD.SelectMoveSamples(myTV, False, True, False, IMD.DirImages, query, MoveFromList, MoveToList)
     End Sub
 
@@ -197,7 +199,6 @@ Partial Public Class frmAnalyzeIM
             MyOutput.Append("----------------------------------------------------------------------------------------------" & vbCrLf)
             MyOutput.Append("Reference Image:                 " & IMD.lCHN(CHNidx).ImgRefName & vbCrLf)
             ' From this point until the end of the method, every failing statement is skipped.
-            ' This includes a description token without ":", where DetailInfo(1) does not exist.
             On Error Resume Next
             If IMD.lCHN(CHNidx).ImgAddName.Count > 0 Then
                 For CHNsubIdx = 0 To IMD.lCHN(CHNidx).ImgAddName.Count - 1
@@ -222,7 +223,7 @@ Partial Public Class frmAnalyzeIM
                     For j = 1 To 32 - Len(DetailInfo(0))
                         MyOutput.Append(" ")
                     Next
-                    MyOutput.Append(DetailInfo(1) & vbCrLf)
+                    MyOutput.Append(If(DetailInfo.Length > 1, DetailInfo(1), "") & vbCrLf)
                 Next
             End If
             MyOutput.Append(vbCrLf)
@@ -554,9 +555,15 @@ Partial Public Class frmAnalyzeIM
                     End If
                     myPBzoom.SizeMode = PictureBoxSizeMode.Zoom
                 End If
+                ' A clip that reaches past the right or bottom edge is moved back into the image.
+                If clip.Right > bmpSource.Width Then clip.X = Math.Max(0, bmpSource.Width - clip.Width)
+                If clip.Bottom > bmpSource.Height Then clip.Y = Math.Max(0, bmpSource.Height - clip.Height)
+                cropImage.Dispose()
                 cropImage = bmpSource.Clone(clip, format)
 
                 e.Graphics.DrawImage(cropImage, 0, 0, zoomSize, zoomSize)
+                cropImage.Dispose()
+                bmpSource.Dispose()
 
 
             Catch ex As Exception

@@ -123,6 +123,54 @@ Public Class AnalysisTests
         End Using
     End Sub
 
+    Private Sub SetPrivate(f As frmAnalyzeIM, name As String, value As Object)
+        GetType(frmAnalyzeIM).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, value)
+    End Sub
+
+    <Fact>
+    Public Sub ClickingTheColourColumnHeaderOfTheChannelGridDoesNothing()
+        InAnalysis(Sub(f, answer)
+            CallPrivate(f, "myDGchn_CellMouseUp", f.myDGchn, New DataGridViewCellMouseEventArgs(1, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            Assert.Same(f.IMD.lCHN(0), f.selCHN)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MagnifierDrawsOnWithoutItsImageAndTheZoomBoxReachesTheImageEdge()
+        InAnalysis(Sub(f, answer)
+            ' A cell outline is being drawn with the magnifier; then a draw without it releases
+            ' the zoom graphics, and the next image cannot be loaded.
+            f.myObject = frmAnalyzeIM.enumObject.mCell
+            SetPrivate(f, "NewPoly", True)
+            f.DlgCellInfo.chkBox.Checked = True
+            f.DrawImg()
+            f.DlgCellInfo.chkBox.Checked = False
+            f.DrawImg()
+            f.DlgCellInfo.chkBox.Checked = True
+            File.Delete(Path.Combine(f.IMD.DirImages, "001_001_B_S1_20.bmp"))
+            f.SetChannel(1)
+            Assert.StartsWith("ERROR at DrawImg", f.txtMenuInfo.Text)
+            Assert.True(CBool(GetType(frmAnalyzeIM).GetField("ReadyToDraw", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+
+            ' A small region 5 px from the right and bottom edges of a red 200 x 200 image.
+            Using src As New Bitmap(200, 200), shown As New Bitmap(180, 180), g As Graphics = Graphics.FromImage(shown)
+                Using sg As Graphics = Graphics.FromImage(src)
+                    sg.Clear(Color.Red)
+                End Using
+                f.myPBzoom.Image = src
+                For Each field In {"ClosestPolyScreenLzoom", "ClosestPolyScreenTzoom"}
+                    SetPrivate(f, field, 190)
+                Next
+                For Each field In {"ClosestPolyScreenWzoom", "ClosestPolyScreenHzoom"}
+                    SetPrivate(f, field, 5)
+                Next
+                CallPrivate(f, "myPBzoom_paint", f.myPBzoom, New PaintEventArgs(g, New Rectangle(0, 0, 180, 180)))
+                f.myPBzoom.Image = Nothing
+                Assert.Equal(Color.Red.ToArgb(), shown.GetPixel(179, 179).ToArgb())
+            End Using
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub PersonalDefinitionLoadedToAllDefinitionsReachesEveryChannel()
         InAnalysis(Sub(f, answer)
