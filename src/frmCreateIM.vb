@@ -240,9 +240,9 @@ Public Class frmCreateIM
     End Sub
 
     Private Sub lbCHNs_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lbCHNs.SelectedIndexChanged
-        ' This lookup assumes each channel's ID equals its position in lbCHNs.
         ' MoveFilesAndReload clears the list after dropping the data.
         If myData Is Nothing Then Exit Sub
+        ' This lookup assumes each channel's ID equals its position in lbCHNs.
         _selCHN = myData.lCHN.Find(Function(o) o.ID = lbCHNs.SelectedIndex)
         ShowSelectedImage()
     End Sub
