@@ -2272,10 +2272,10 @@ VersionUnreadable:
             If Not ReSave Then
                 For nID = 0 To lFOV.Count - 1
                     Dim curFOV As FOV = _lFOV(nID)
-                    ' Each FOV file holds only that FOV's cells and polygons, and the overlaps of its cells.
-                    Dim cellsOfFOV As List(Of CELL) = _lCELL.Where(Function(o) o.FOVID_fk = curFOV.ID).ToList
-                    SaveListOfCells(cellsOfFOV, Path.Combine(DirMetadata, _lFOV(nID).ID & "_CELL.DAT"))
-                    SaveListOfOVLs(_lOVL.Where(Function(o) cellsOfFOV.Exists(Function(c) c.ID = o.CELL_A_id)).ToList, Path.Combine(DirMetadata, _lFOV(nID).ID & "_OVL.DAT"))
+                    ' Each FOV file holds only that FOV's cells and polygons, and the overlaps of its
+                    ' cells; a cell's ID is its index in lCELL.
+                    SaveListOfCells(_lCELL.Where(Function(o) o.FOVID_fk = curFOV.ID).ToList, Path.Combine(DirMetadata, _lFOV(nID).ID & "_CELL.DAT"))
+                    SaveListOfOVLs(_lOVL.Where(Function(o) _lCELL(o.CELL_A_id).FOVID_fk = curFOV.ID).ToList, Path.Combine(DirMetadata, _lFOV(nID).ID & "_OVL.DAT"))
                     SaveListOfPoly(_lPOLY.Where(Function(o) o.FOVID_FK = curFOV.ID).ToList, Path.Combine(DirMetadata, _lFOV(nID).ID & "_POLY.DAT"))
                 Next
             End If

@@ -123,7 +123,7 @@ Public Class frmMarkers
         ' Also runs when the user answers No. After a deletion the controls first show the marker
         ' now selected, so the deleted marker's values are not written into it.
         UpdateMarkersFromList()
-        If Not frmAnalyzeIM.IMD.lMarker.Contains(selectedMarker) And lbMarkers.SelectedIndex >= 0 Then lbMarkers_Click(lbMarkers, EventArgs.Empty)
+        If Not frmAnalyzeIM.IMD.lMarker.Contains(selectedMarker) Then lbMarkers_Click(lbMarkers, EventArgs.Empty)
         UpdateMarkersFromGUI()
     End Sub
 

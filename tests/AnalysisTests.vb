@@ -1,5 +1,10 @@
 Public Class AnalysisTests
 
+    ''' <summary>A private field of the analysis window, to read or set as its own code does.</summary>
+    Private Function PrivateField(name As String) As Reflection.FieldInfo
+        Return GetType(frmAnalyzeIM).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    End Function
+
     <Fact>
     Public Sub LoadingADataSetGivesItsSamplesFovsChannelsAndCells()
         InAnalysis(Sub(f, answer)
@@ -101,7 +106,7 @@ Public Class AnalysisTests
     <Fact>
     Public Sub LetterShortcutsInTheTreeStayOutOfItsSearch()
         InAnalysis(Sub(f, answer)
-            Dim tv = CType(GetType(frmAnalyzeIM).GetField("myTV", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), TreeViewScrolled)
+            Dim tv = CType(PrivateField("myTV").GetValue(f), TreeViewScrolled)
             Dim key As New KeyEventArgs(Keys.A)
             tv.EventKeyDown(tv, key)
             Assert.True(key.SuppressKeyPress)
@@ -123,10 +128,6 @@ Public Class AnalysisTests
         End Using
     End Sub
 
-    Private Sub SetPrivate(f As frmAnalyzeIM, name As String, value As Object)
-        GetType(frmAnalyzeIM).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, value)
-    End Sub
-
     <Fact>
     Public Sub ClickingTheColourColumnHeaderOfTheChannelGridDoesNothing()
         InAnalysis(Sub(f, answer)
@@ -141,7 +142,7 @@ Public Class AnalysisTests
             ' A cell outline is being drawn with the magnifier; then a draw without it releases
             ' the zoom graphics, and the next image cannot be loaded.
             f.myObject = frmAnalyzeIM.enumObject.mCell
-            SetPrivate(f, "NewPoly", True)
+            PrivateField("NewPoly").SetValue(f, True)
             f.DlgCellInfo.chkBox.Checked = True
             f.DrawImg()
             f.DlgCellInfo.chkBox.Checked = False
@@ -150,7 +151,7 @@ Public Class AnalysisTests
             File.Delete(Path.Combine(f.IMD.DirImages, "001_001_B_S1_20.bmp"))
             f.SetChannel(1)
             Assert.StartsWith("ERROR at DrawImg", f.txtMenuInfo.Text)
-            Assert.True(CBool(GetType(frmAnalyzeIM).GetField("ReadyToDraw", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+            Assert.True(CBool(PrivateField("ReadyToDraw").GetValue(f)))
 
             ' A small region 5 px from the right and bottom edges of a red 200 x 200 image.
             Using src As New Bitmap(200, 200), shown As New Bitmap(180, 180), g As Graphics = Graphics.FromImage(shown)
@@ -159,10 +160,10 @@ Public Class AnalysisTests
                 End Using
                 f.myPBzoom.Image = src
                 For Each field In {"ClosestPolyScreenLzoom", "ClosestPolyScreenTzoom"}
-                    SetPrivate(f, field, 190)
+                    PrivateField(field).SetValue(f, 190)
                 Next
                 For Each field In {"ClosestPolyScreenWzoom", "ClosestPolyScreenHzoom"}
-                    SetPrivate(f, field, 5)
+                    PrivateField(field).SetValue(f, 5)
                 Next
                 CallPrivate(f, "myPBzoom_paint", f.myPBzoom, New PaintEventArgs(g, New Rectangle(0, 0, 180, 180)))
                 f.myPBzoom.Image = Nothing
