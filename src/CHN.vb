@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
-Imports Ciloci.Flee
-Imports Ciloci.Flee.CalcEngine
+Imports Flee.PublicTypes
+Imports Flee.CalcEngine.PublicTypes
 Imports System.Drawing
 
 ''' <summary>

@@ -1,4 +1,4 @@
-Imports Ciloci.Flee
+Imports Flee.PublicTypes
 Imports System.IO
 Imports System.Math
 Imports System.Threading
@@ -471,8 +471,6 @@ Public Class Data
             Next
         Next
 
-        Dim sw = New System.Diagnostics.Stopwatch()
-        sw.Start()
 
 
         ' Channels are walked from last to first because overlaps are stored only with CHN_A below
@@ -482,7 +480,6 @@ Public Class Data
         ' previous run.
         For tmp_cur_chn_id As Integer = lCHN.Count - 1 To 0 Step -1
             With lCHN(tmp_cur_chn_id)
-                Dim CurrentTime As Double = sw.ElapsedMilliseconds
                 System.Windows.Forms.Application.DoEvents()
 
                 For DefOvlCount As Integer = 0 To .DefOvl.Count - 1
@@ -502,7 +499,6 @@ Public Class Data
                         End If
                     Next
                 Next
-                CurrentTime = sw.ElapsedMilliseconds
                 System.Windows.Forms.Application.DoEvents()
                 For Each CELL In (From C In lCELL Where C.CHNID_fk = .ID)
                     ' A cell outside the set is never in the subset, and its subset expression is
@@ -542,7 +538,6 @@ Public Class Data
                         End With
                     End If
                 Next
-                CurrentTime = sw.ElapsedMilliseconds
                 System.Windows.Forms.Application.DoEvents()
             End With
         Next
@@ -2139,8 +2134,6 @@ VersionUnreadable:
     End Sub
 
     Public Sub LoadDataSetFromFiles(ByVal FullMetaDataFileName As String)
-        Dim sw = New System.Diagnostics.Stopwatch()
-        sw.Start()
 
         ' This runs first because the header dates were written with the creating machine's
         ' culture. Switching the thread culture here lets DateTime.Parse in the version check and
@@ -2242,7 +2235,6 @@ VersionUnreadable:
             MsgBox("could not load dataset: " & vbNewLine & ex.Message.ToString)
         End Try
 
-        sw.Stop()
 
 
         System.GC.Collect()

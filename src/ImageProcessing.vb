@@ -28,7 +28,7 @@ Public Class ImageProcessing
     ''' the earlier one. W and H receive the reference image size.
     ''' </summary>
     Public Sub AnalyzeChannelImage(ByVal myIPM As ImageProcessingMethod, ByVal myRefImgFFN As String, ByVal myBinImgFFN As String, ByVal mylAddImgFFN As List(Of String), ByRef myRegions As List(Of clsRegion), ByVal Annotation As Boolean, ByRef W As Integer, ByRef H As Integer)
-        Dim i, j As Integer
+        Dim i As Integer
         'Get Filenames
         Dim myRefImgFN As String = myRefImgFFN
         Dim myBinImgFN As String = myBinImgFFN
@@ -960,15 +960,6 @@ Public Class ImageProcessing
         MaxX = OriginalImage.GetUpperBound(0) + 1
         MaxY = OriginalImage.GetUpperBound(1) + 1
         Dim Label As Integer
-        Dim ListPosX As Integer
-        Dim ListPosY As Integer
-        Dim ListSpotPixelCoord As List(Of Point)
-        Dim PixelCount As Integer
-        Dim SumGV As Integer
-        Dim Perc95 As Integer
-        Dim P95Start As Integer
-        Dim x0 As Integer
-        Dim y0 As Integer
         Dim xn As Integer
         Dim yn As Integer
         Dim xs As Integer
@@ -1159,15 +1150,6 @@ Public Class ImageProcessing
         MaxX = OriginalImage.GetUpperBound(0) + 1
         MaxY = OriginalImage.GetUpperBound(1) + 1
         Dim Label As Integer
-        Dim ListPosX As Integer
-        Dim ListPosY As Integer
-        Dim ListSpotPixelCoord As List(Of Point)
-        Dim PixelCount As Integer
-        Dim SumGV As Integer
-        Dim Perc95 As Integer
-        Dim P95Start As Integer
-        Dim x0 As Integer
-        Dim y0 As Integer
         Dim xn As Integer
         Dim yn As Integer
         Dim xs As Integer
@@ -1557,11 +1539,9 @@ Public Class ImageProcessing
         'Get direction from point to the next point (CW)
         'Get direction from point to the previous point (CW)
         'Obtain RegionBorderSetting 
-        Dim done As Boolean
         Dim i As Integer
         Dim dir1 As Integer
         Dim dir2 As Integer
-        Dim tempP As Point
         ' Two points mean a single pixel traced to itself. It becomes eight points at distance d
         ' from the pixel centre, a regular octagon of about 0.97 square pixels.
         If C.Count = 2 Then
@@ -1840,11 +1820,6 @@ Public Class ImageProcessing
         Dim myPoint As New PointF
         Dim dPerimeter As Single = 0
         Dim dArea As Single = 0
-        Dim CoGX1 As Single
-        Dim CoGX2 As Single
-        Dim CoGY1 As Single
-        Dim CoGY2 As Single
-        Dim rad As Single
         Dim tmp As Single
         Dim dFL As Single
         Dim dFW As Single
@@ -2121,9 +2096,7 @@ Public Class ImageProcessing
         Dim y As Integer
         Dim MaxX As Integer
         Dim MaxY As Integer
-        Dim i As Integer
         Dim j As Integer
-        Dim k As Integer
         MaxX = InArr.GetUpperBound(0) + 1
         MaxY = InArr.GetUpperBound(1) + 1
         If MaxSizeToKeep = 0 Then MaxSizeToKeep = MaxX * MaxY
@@ -2270,8 +2243,6 @@ Public Class ImageProcessing
         Dim x As Integer
         Dim y As Integer
         Dim Sum As Integer
-        Dim ImgMeanGV As Single
-        Dim SumGV As Integer
 
         Try
             myImage = New Bitmap(FileName)

@@ -7,7 +7,6 @@ Imports System.Drawing.Imaging
 Imports System.Runtime.InteropServices
 
 Partial Public Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
 
     Private Sub CreateOVLDefdatagridview()
         ' With AutoGenerateColumns off, only the columns added below are shown. Each
@@ -163,20 +162,16 @@ Partial Public Class frmAnalyzeIM
         ' only after the data, grids and report objects exist, so calls made earlier do nothing.
         If ReadyToDraw Then
             ReadyToDraw = False
-            Dim stpw As New Stopwatch
-            Dim elapsedTime As Double
 
             ' Starts from the last stored factor. It is recomputed only while a cell is being
             ' drawn with the zoom box checked.
             Dim myZoomBoxFactorT As Single = myZoomBoxFactor
 
             Try
-                stpw.Start()
                 ImgFFN = Path.Combine(IMD.DirImages, IMD.GetImageFN(selSMP, selFOV, selCHN))
 
                 myG.Clear(Color.Gray)
 
-                elapsedTime = stpw.ElapsedMilliseconds
 
                 ' The image file is reloaded only when the file name changes. IMGw and IMGh always
                 ' come from the last file loaded.
@@ -185,18 +180,15 @@ Partial Public Class frmAnalyzeIM
                     Dim shownImg As Image = myImg
                     myImg = Bitmap.FromFile(ImgFFN)
                     If shownImg IsNot Nothing Then shownImg.Dispose()
-                    elapsedTime = stpw.ElapsedMilliseconds
 
                     IMGw = myImg.Width
                     IMGh = myImg.Height
 
                 End If
-                elapsedTime = stpw.ElapsedMilliseconds
                 If ImgFFN.ToLower().EndsWith(".tiff") Or ImgFFN.ToLower().EndsWith(".tif") Then
                     ' A TIFF file is opened again on every draw and disposed at the end of the
                     ' Using block.
                     Using bmp8Bit As Bitmap = getBitmap8Bit(ImgFFN)
-                        elapsedTime = stpw.ElapsedMilliseconds
                         myG.DrawImage(bmp8Bit, IMGdx, IMGdy, CInt(IMGzoom * IMGw), CInt(IMGzoom * IMGh))
                         If myObject = enumObject.mCell And DlgCellInfo.chkBox.Checked And NewPoly Then
                             ' The magnifier factor is the maximum total zoom divided by the
@@ -265,7 +257,6 @@ Partial Public Class frmAnalyzeIM
 
                 End If
 
-                elapsedTime = stpw.ElapsedMilliseconds
 
                 ImgFFNold = ImgFFN
                 txtMenuInfo.Text = System.IO.Path.GetFileName(IMD.FNMetadata) + "/" + System.IO.Path.GetFileName((ImgFFN))
@@ -334,11 +325,8 @@ Partial Public Class frmAnalyzeIM
                     End If
                 End If
             End If
-            elapsedTime = stpw.ElapsedMilliseconds
             ' Invalidate makes the PictureBox repaint from myB.
             myPB.Invalidate() 'invalidate the picbox rectangle
-            elapsedTime = stpw.ElapsedMilliseconds
-            stpw.Stop()
 
             ReadyToDraw = True
         End If
@@ -549,10 +537,7 @@ Partial Public Class frmAnalyzeIM
         Next
 
         If flgDrawCells Then
-            Dim stpw2 As New Stopwatch
 
-            stpw2.Start()
-            Dim elapsedTime As Double = stpw2.ElapsedMilliseconds
 
             Dim state As CELLSTATE2 = CELLSTATE2.na
             ' Channels are drawn from last to first, so the outlines of channel 0 are drawn last
@@ -620,7 +605,6 @@ Partial Public Class frmAnalyzeIM
                     Next j
                 End If
             Next i
-            elapsedTime = stpw2.ElapsedMilliseconds
         End If
     End Sub
 

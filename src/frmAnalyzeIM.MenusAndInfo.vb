@@ -3,7 +3,6 @@ Imports System.Drawing.Imaging
 Imports System.Runtime.InteropServices
 
 Partial Public Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
 
 
     Private Sub chkReportShowCF_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkReportShowCF.CheckedChanged
@@ -505,15 +504,7 @@ Partial Public Class frmAnalyzeIM
     End Sub
 
     Private Sub myPBzoom_paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles myPBzoom.Paint
-        Dim ROIPolyZoom As Drawing2D.GraphicsPath
-        Dim br, blockregion, p1zoomLT, p2zoomRT, p3zoomRB, _
-            p4zoomLB, pBresCrossHair1, pBresCrossHair2 As Drawing2D.Matrix
-        Dim zoomFactorL, zoomFactorT, posXL, posXT As Single
-        Dim ImgClip As Bitmap
-        Dim imgZoomSizeX, imgZoomSizeY, zoomSize As Integer
-        Dim isBackCF As Boolean
-        Dim bb As Drawing.Point
-        Dim myPBzoomGraphics As Graphics
+        Dim zoomSize As Integer
 
         ' The zoom view always draws a square of 180 pixels.
         zoomSize = 180

@@ -1,5 +1,4 @@
 Partial Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents TabControl As System.Windows.Forms.TabControl
     Friend WithEvents tabFOVs As System.Windows.Forms.TabPage

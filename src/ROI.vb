@@ -69,14 +69,8 @@ Public Class ROI
     End Sub
 
     Private Sub GetPointsInsidePolygon()
-        Dim performanceTestArray(10) As Double
-        Dim STP As New Stopwatch
-        STP.Start()
         Dim grPath As New Drawing2D.GraphicsPath
-        Dim unusedPoints As New List(Of Point)
-        performanceTestArray(0) = STP.ElapsedMilliseconds
         grPath.AddPolygon(P)
-        performanceTestArray(1) = STP.ElapsedMilliseconds
         Pinside = New List(Of Point)
 
         ' Bounds are inclusive, so pixels on the box edges are tested too.
@@ -88,9 +82,6 @@ Public Class ROI
             Next
         Next
         grPath.Dispose()
-        performanceTestArray(3) = STP.ElapsedMilliseconds
-
-        STP.Stop()
     End Sub
 
     Public Sub CalculateAreaAndPerimeter()

@@ -2,11 +2,10 @@ Imports System.Runtime.InteropServices
 Imports System.Math
 Imports System.Text
 Imports BitMiracle.LibTiff.Classic
-Imports ClipperLib
+Imports VexTile.ClipperLib
 Imports System.ComponentModel
 
 Partial Public Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Builds two text tables for the selected FOV: one of all cells of the selected channel, and

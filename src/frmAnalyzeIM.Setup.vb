@@ -1,5 +1,4 @@
 Partial Public Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
 
     Public Property selFOV As FOV
     Public Property selSMP As SMP

@@ -1,15 +1,6 @@
 Option Strict On
 
 Partial Public Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
-
-#Region "Zoom"
-#End Region
-
-#Region "Screen-Interactions, no FOV"
-
-
-#End Region
 
 #Region "MouseMovements"
     Private Sub myPB_MouseDown(sender As Object, e As MouseEventArgs) Handles myPB.MouseDown
@@ -122,9 +113,6 @@ Partial Public Class frmAnalyzeIM
                     Dim tmpClosestPolyID As Integer = Me.ClosestPolyID
 
                     Dim polys As New List(Of Integer)
-                    Dim T1 As New Stopwatch
-                    T1.Start()
-                    Dim T2 As Double
                     Dim nrOfPolys As Integer = 0
                     For a = 0 To IMD.lselCellID.Count - 1
                         ' Cell IDs in lselCellID index both IMD.lCELL and IMD.lPOLY. The same ID
@@ -134,7 +122,6 @@ Partial Public Class frmAnalyzeIM
                             polys.Add(IMD.lselCellID(a))
                         End If
                     Next
-                    T2 = T1.ElapsedMilliseconds
 
                     If nrOfPolys > 0 Then
                         Dim x As Double = Me.GetImageXfromScreen(e.X)
@@ -146,9 +133,6 @@ Partial Public Class frmAnalyzeIM
                         ' compared, so no square root is needed.
                         Dim tmpDist1 As Double = Math.Pow(x - IMD.lPOLY(polys(0)).P(0).X, 2) + Math.Pow(y - IMD.lPOLY(polys(0)).P(0).Y, 2)
 
-                        T1.Stop()
-                        T1.Reset()
-                        T1.Start()
 
                         For a = 0 To polys.Count - 1
 
@@ -242,7 +226,6 @@ Partial Public Class frmAnalyzeIM
 
                         End If
 
-                        T2 = T1.ElapsedMilliseconds
 
                     End If
 
@@ -328,10 +311,7 @@ Partial Public Class frmAnalyzeIM
 
         ' The selected-cell list is rebuilt only when the FOV actually changes.
         If ID <> IMD.selFOVid Then
-            Dim T1 As New Stopwatch
-            T1.Start()
             IMD.SetlselCellID(ID)
-            Dim T2 As Double = T1.ElapsedMilliseconds
             ' Pending messages are processed before DrawImg, so queued input handlers may run in
             ' between.
             Application.DoEvents()

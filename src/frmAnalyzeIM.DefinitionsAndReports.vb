@@ -1,7 +1,6 @@
 Imports System.IO
 
 Partial Public Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
 
     Private Sub myDGSetDef_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles myDGSetDef.CellContentClick
         Dim myRowIndex As Integer = e.RowIndex

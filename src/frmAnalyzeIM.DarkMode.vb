@@ -1,22 +1,17 @@
 Imports System.Math
-Imports ClipperLib
+Imports VexTile.ClipperLib
 Imports System.ComponentModel.Design
 Imports BitMiracle.LibTiff.Classic
 Imports System.Runtime.CompilerServices
 Imports System.Drawing.Drawing2D
 Imports System.IO.Ports
 Imports System.Runtime.InteropServices
-Imports Ciloci.Flee
-Imports Ciloci.Flee.CalcEngine
+Imports Flee.PublicTypes
+Imports Flee.CalcEngine.PublicTypes
 Imports System.Security.Cryptography
 Imports System.Dynamic
 
 Partial Public Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
-
-
-#Region "_____Vars"
-#End Region
 
 #Region "COLOR"
 

@@ -1,5 +1,4 @@
 Partial Class frmAnalyzeIM
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents optRemove As System.Windows.Forms.RadioButton
     Friend WithEvents ShowCellInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
