@@ -272,7 +272,7 @@ Public Class Calc
 		Next
 		'Normalize the EFDs. I,e. size to a1 or x1 to one
 		If NormSize = True Or NormOrientation = True Then
-			Dim AN, BN, CN, DN As New List(Of Double)
+			Dim AN, BN, CN, DN As List(Of Double)
 			' AN to DN are the same lists as A to D, so the results overwrite the inputs in place.
 			' a10 to d10 and A(0) are copied before any write. Each harmonic reads all four inputs
 			' into AH to DH before writing.

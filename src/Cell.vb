@@ -60,7 +60,7 @@ End Class
 ''' <summary>
 ''' Display state of a cell; na must stay 0, since a state above 0 is drawn.
 ''' </summary>
-Public Enum CELLSTATE2 As Integer
+Public Enum CELLSTATE As Integer
     na = 0
     valNOT
     ValSet

@@ -43,7 +43,7 @@ Module GrahamScan
 
                 ' Of several equally low points the leftmost is taken.
                 If inPoints(i).Y < stPoint.Y OrElse (inPoints(i).Y = stPoint.Y AndAlso inPoints(i).X < stPoint.X) Then
-                    stPoint = CType(inPoints(i), PointF)
+                    stPoint = inPoints(i)
                     r = i
                 End If
             Next

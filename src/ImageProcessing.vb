@@ -33,7 +33,6 @@ Public Class ImageProcessing
         Dim myRefImgFN As String = myRefImgFFN
         Dim myBinImgFN As String = myBinImgFFN
         myRegions = New List(Of clsRegion)
-        Dim CellAnnotation As Integer = 0
 
         'Store everything in subdir "Debug"
         Dim mySaveDir As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(myRefImgFN), "Debug")

@@ -313,7 +313,7 @@ Partial Public Class frmAnalyzeIM
 
                     If DlgCellInfo.chkBox.Checked Then
                         If myPBzoom.Image IsNot Nothing AndAlso myPBzoom.Image IsNot myBzoom Then myPBzoom.Image.Dispose()
-                        myPBzoom.Image = CType(myBzoom, Image)
+                        myPBzoom.Image = myBzoom
                         myPBzoom.Left = Me.Width - 213
                         myPBzoom.Top = 58
                         myPBzoom.BorderStyle = BorderStyle.FixedSingle
@@ -374,7 +374,7 @@ Partial Public Class frmAnalyzeIM
         Dim myBrushB As New SolidBrush(Color.DarkGray)
 
         For Each R In tmpROIs
-            Dim myPaI(0 To CInt(R.P.Count) - 1) As PointF
+            Dim myPaI(0 To R.P.Count - 1) As PointF
             For ii = 0 To myPaI.Length - 1
                 myPaI(ii) = New PointF(R.P(ii).X, R.P(ii).Y)
             Next ii
@@ -539,7 +539,7 @@ Partial Public Class frmAnalyzeIM
         If flgDrawCells Then
 
 
-            Dim state As CELLSTATE2 = CELLSTATE2.na
+            Dim state As CELLSTATE = CELLSTATE.na
             ' Channels are drawn from last to first, so the outlines of channel 0 are drawn last
             ' and lie on top.
             For i = IMD.lCHN.Count - 1 To 0 Step -1
@@ -569,7 +569,7 @@ Partial Public Class frmAnalyzeIM
                         ' in lCHN, not a stored ID, so the order of lCHN must match those values.
                         If myCELL.CHNID_fk = i Then
 
-                            state = CELLSTATE2.na
+                            state = CELLSTATE.na
 
 
                             ' When the counting frame is enabled, a cell outside it (ValCFR False)
@@ -577,27 +577,27 @@ Partial Public Class frmAnalyzeIM
                             ' set state, provided the channel shows sub sets.
                             If Not (Not myCELL.ValCFR And IMD.CF_enabled) Then
                                 If myCELL.ValSet Then
-                                    If IMD.lCHN(i).ShowSet Then state = CELLSTATE2.ValSet
+                                    If IMD.lCHN(i).ShowSet Then state = CELLSTATE.ValSet
                                     If myCELL.ValSubSet Then
-                                        If IMD.lCHN(i).ShowSubSet Then state = CELLSTATE2.ValSubSet
+                                        If IMD.lCHN(i).ShowSubSet Then state = CELLSTATE.ValSubSet
                                     End If
                                 Else
-                                    If IMD.lCHN(i).ShowNotSet Then state = CELLSTATE2.valNOT
+                                    If IMD.lCHN(i).ShowNotSet Then state = CELLSTATE.valNOT
                                 End If
                             Else
                                 'NOT VALID CFR
-                                If IMD.lCHN(i).ShowNotSet Then state = CELLSTATE2.valNOT
+                                If IMD.lCHN(i).ShowNotSet Then state = CELLSTATE.valNOT
                             End If
 
                             If state > 0 Then
 
                                 Dim myPoly As POLY = IMD.lPOLY(myCELL.ID)
                                 Dim myPAscr() As PointF = GetPolyScreenFromImg(myPoly.P, MagZoom)
-                                If state = CELLSTATE2.valNOT Then
+                                If state = CELLSTATE.valNOT Then
                                     myG.DrawPolygon(myPenCFR, myPAscr)
-                                ElseIf state = CELLSTATE2.ValSet Then
+                                ElseIf state = CELLSTATE.ValSet Then
                                     myG.DrawPolygon(myPenNotSet, myPAscr)
-                                ElseIf state = CELLSTATE2.ValSubSet Then
+                                ElseIf state = CELLSTATE.ValSubSet Then
                                     myG.DrawPolygon(myPenSubSet, myPAscr)
                                 End If
                             End If
