@@ -1,7 +1,4 @@
-Imports System.Windows.Forms
 Imports Flee.PublicTypes
-Imports Flee.CalcEngine.PublicTypes
-Imports System.Drawing
 
 ''' <summary>
 ''' Imaging channel with set and subset filter expressions, overlap rules and report switches.

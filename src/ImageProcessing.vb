@@ -1,11 +1,5 @@
 Option Explicit On
 Imports System.Drawing.Imaging
-Imports System.Runtime.InteropServices
-Imports Microsoft.VisualBasic.ApplicationServices
-Imports System.Windows
-Imports System.Drawing
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports System.Security.Cryptography
 Imports System.IO
 
 ''' <summary>

@@ -1,5 +1,4 @@
 Imports Flee.PublicTypes
-Imports Flee.CalcEngine.PublicTypes
 
 
 ''' <summary>

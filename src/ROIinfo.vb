@@ -1,5 +1,3 @@
-Imports System.Drawing
-
 Public Class ROIinfo
     Property Color As Color
     Property LineWidthPx As Integer

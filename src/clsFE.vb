@@ -1,8 +1,6 @@
 Option Explicit On
 Option Infer Off
 Imports System.Math
-Imports System.Collections.Generic
-Imports System.Linq
 
 ''' <summary>
 ''' Per-sample totals. TreeColor is derived from how many of the sample's fields the user has

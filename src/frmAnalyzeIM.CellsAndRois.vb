@@ -1,9 +1,6 @@
-Imports System.Runtime.InteropServices
 Imports System.Math
 Imports System.Text
-Imports BitMiracle.LibTiff.Classic
 Imports VexTile.ClipperLib
-Imports System.ComponentModel
 
 Partial Public Class frmAnalyzeIM
 

@@ -1,16 +1,3 @@
-Imports System.Math
-Imports VexTile.ClipperLib
-Imports System.ComponentModel.Design
-Imports BitMiracle.LibTiff.Classic
-Imports System.Runtime.CompilerServices
-Imports System.Drawing.Drawing2D
-Imports System.IO.Ports
-Imports System.Runtime.InteropServices
-Imports Flee.PublicTypes
-Imports Flee.CalcEngine.PublicTypes
-Imports System.Security.Cryptography
-Imports System.Dynamic
-
 Partial Public Class frmAnalyzeIM
 
 #Region "COLOR"

@@ -1,10 +1,7 @@
 Imports System.IO
-Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 Imports BitMiracle.LibTiff.Classic
-Imports System.Drawing.Imaging
-Imports System.Runtime.InteropServices
 
 Partial Public Class frmAnalyzeIM
 

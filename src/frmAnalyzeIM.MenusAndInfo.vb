@@ -1,6 +1,4 @@
-Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
-Imports System.Runtime.InteropServices
 
 Partial Public Class frmAnalyzeIM
 

@@ -1,6 +1,3 @@
-Imports System.Drawing
-
-
 Public Class frmMarkers
 
     Private Sub frmMarkers_Load(sender As Object, e As EventArgs) Handles MyBase.Load
